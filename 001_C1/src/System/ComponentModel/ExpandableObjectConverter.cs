@@ -1,0 +1,8 @@
+using System.ComponentModel.Design.Serialization;
+
+namespace System.ComponentModel
+{
+	internal class ExpandableObjectConverter
+	{
+	}
+}

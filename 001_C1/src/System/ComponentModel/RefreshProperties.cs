@@ -1,0 +1,12 @@
+namespace System.ComponentModel
+{
+    /// <summary>
+    /// Local copy of the framework enum so design attributes compile on this platform.
+    /// </summary>
+    internal enum RefreshProperties
+    {
+        Default,
+        All,
+        Repaint,
+    }
+}
