@@ -15,5 +15,7 @@ namespace C1.Win.C1FlexGrid
 		Raised = 4,
         /// <summary>Draw a inset-like focus.</summary>
         Inset = 5,
+		/// <summary>Never draw a focus rectangle (same as None).</summary>
+		Never = None,
 	}
 }

@@ -19,5 +19,9 @@ namespace C1.Win.C1FlexGrid
 		Collapsed = 5,
 		/// <summary>Indicates an expanded node.</summary>
 		Expanded  = 6,
+		/// <summary>Indicates the sort-ascending glyph (same as Ascending).</summary>
+		SortUp = Ascending,
+		/// <summary>Indicates the sort-descending glyph (same as Descending).</summary>
+		SortDown = Descending,
 	}
 }
