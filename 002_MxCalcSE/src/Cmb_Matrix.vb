@@ -233,4 +233,16 @@ Public Class Cmb_Matrix
         End Set
     End Property
 
+    ''' <summary>
+    ''' CmbMatrix(name) reads and sets CmbMatrix_Size(name).
+    ''' </summary>
+    Default Public Property Item(ByVal name As String) As Point
+        Get
+            Return CmbMatrix_Size(name)
+        End Get
+        Set(ByVal value As Point)
+            CmbMatrix_Size(name) = value
+        End Set
+    End Property
+
 End Class

@@ -95,11 +95,11 @@ Partial Public Class Date_Time
         Dim int_top As Int32
 
         If Curr_Skin = 0 Then
-            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "\Function.gif")
-            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "\FunctionPressed.gif")
+            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "/Function.gif")
+            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "/FunctionPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "\Function1.gif")
-            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "\FunctionPressed1.gif")
+            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "/Function1.gif")
+            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "/FunctionPressed1.gif")
 
         End If
         ' Index 0 is never filled; buttons 1 to 18 go on the form and 19 to 27 on Panel2.
@@ -256,11 +256,11 @@ Partial Public Class Date_Time
         ' The menu button is cut from a second sprite sheet, so the bitmap variables are reloaded
         ' after all the other keys are done.
         If Curr_Skin = 0 Then
-            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "\MxCalc_Potrait.gif")
-            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "\MxCalc_PotraitPressed.gif")
+            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "/MxCalc_Potrait.gif")
+            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "\MxCalc_Potrait1.gif")
-            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "\MxCalc_PotraitPressed1.gif")
+            bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "/MxCalc_Potrait1.gif")
+            bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "/MxCalc_PotraitPressed1.gif")
         End If
 
         int_height = 26

@@ -178,13 +178,13 @@ Partial Public Class Date_Time
         ' Only skins 0 and 1 load artwork. Any other Curr_Skin leaves img1 and img2 as Nothing
         ' when they are passed to Copy.
         If Curr_Skin = 0 Then
-            img1 = New System.Drawing.Bitmap(AppPath() & "\Menu.gif")
-            img2 = New System.Drawing.Bitmap(AppPath() & "\Menu_Pressed.gif")
+            img1 = New System.Drawing.Bitmap(AppPath() & "/Menu.gif")
+            img2 = New System.Drawing.Bitmap(AppPath() & "/Menu_Pressed.gif")
 
 
         ElseIf Curr_Skin = 1 Then
-            img1 = New System.Drawing.Bitmap(AppPath() & "\Menu1.gif")
-            img2 = New System.Drawing.Bitmap(AppPath() & "\Menu_Pressed1.gif")
+            img1 = New System.Drawing.Bitmap(AppPath() & "/Menu1.gif")
+            img2 = New System.Drawing.Bitmap(AppPath() & "/Menu_Pressed1.gif")
 
 
         End If
@@ -266,13 +266,13 @@ Partial Public Class Date_Time
         Menubtn(11).PressedImage = Copy(img2, (xx), (yy))
 
         If Curr_Skin = 0 Then
-            img1 = New System.Drawing.Bitmap(AppPath() & "\MenuNext.gif")
-            img2 = New System.Drawing.Bitmap(AppPath() & "\MenuNext_Pressed.gif")
+            img1 = New System.Drawing.Bitmap(AppPath() & "/MenuNext.gif")
+            img2 = New System.Drawing.Bitmap(AppPath() & "/MenuNext_Pressed.gif")
 
 
         ElseIf Curr_Skin = 1 Then
-            img1 = New System.Drawing.Bitmap(AppPath() & "\MenuNext1.gif")
-            img2 = New System.Drawing.Bitmap(AppPath() & "\MenuNext_Pressed1.gif")
+            img1 = New System.Drawing.Bitmap(AppPath() & "/MenuNext1.gif")
+            img2 = New System.Drawing.Bitmap(AppPath() & "/MenuNext_Pressed1.gif")
 
 
         End If

@@ -557,11 +557,11 @@ Public Class Equation_Solver
         Dim sFileName3 As Bitmap
 
         If Curr_Skin = 0 Then
-            sFileName2 = New Bitmap(AppPath() & "\Function.gif")
-            sFileName3 = New Bitmap(AppPath() & "\FunctionPressed.gif")
+            sFileName2 = New Bitmap(AppPath() & "/Function.gif")
+            sFileName3 = New Bitmap(AppPath() & "/FunctionPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            sFileName2 = New Bitmap(AppPath() & "\Function1.gif")
-            sFileName3 = New Bitmap(AppPath() & "\FunctionPressed1.gif")
+            sFileName2 = New Bitmap(AppPath() & "/Function1.gif")
+            sFileName3 = New Bitmap(AppPath() & "/FunctionPressed1.gif")
         End If
 
         ' Index 0 is the mode-list button on Panel1. Indexes 1–3 are Enter, Clear All and Back, 4
@@ -672,11 +672,11 @@ Public Class Equation_Solver
         ' Button 4 takes its image from a different sheet, so both bitmaps are replaced before it
         ' is cropped.
         If Curr_Skin = 0 Then
-            sFileName2 = New Bitmap(AppPath() & "\MxCalc_Potrait.gif")
-            sFileName3 = New Bitmap(AppPath() & "\MxCalc_PotraitPressed.gif")
+            sFileName2 = New Bitmap(AppPath() & "/MxCalc_Potrait.gif")
+            sFileName3 = New Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            sFileName2 = New Bitmap(AppPath() & "\MxCalc_Potrait1.gif")
-            sFileName3 = New Bitmap(AppPath() & "\MxCalc_PotraitPressed1.gif")
+            sFileName2 = New Bitmap(AppPath() & "/MxCalc_Potrait1.gif")
+            sFileName3 = New Bitmap(AppPath() & "/MxCalc_PotraitPressed1.gif")
         End If
 
         int_height = 26
@@ -1027,11 +1027,11 @@ Public Class Equation_Solver
         Dim sFileName3 As Bitmap
 
         If Curr_Skin = 0 Then
-            sFileName2 = New Bitmap(AppPath & "\Menu.gif")
-            sFileName3 = New Bitmap(AppPath & "\Menu_Pressed.gif")
+            sFileName2 = New Bitmap(AppPath & "/Menu.gif")
+            sFileName3 = New Bitmap(AppPath & "/Menu_Pressed.gif")
         ElseIf Curr_Skin = 1 Then
-            sFileName2 = New Bitmap(AppPath & "\Menu1.gif")
-            sFileName3 = New Bitmap(AppPath & "\Menu_Pressed1.gif")
+            sFileName2 = New Bitmap(AppPath & "/Menu1.gif")
+            sFileName3 = New Bitmap(AppPath & "/Menu_Pressed1.gif")
         End If
 
         int_height = 50
@@ -1096,11 +1096,11 @@ Public Class Equation_Solver
         Menubtn(11).PressedImage = Copy(sFileName3, LEFT_VALUE, TOP_VALUE)
 
         If Curr_Skin = 0 Then
-            sFileName2 = New Bitmap(AppPath & "\MenuNext.gif")
-            sFileName3 = New Bitmap(AppPath & "\MenuNext_Pressed.gif")
+            sFileName2 = New Bitmap(AppPath & "/MenuNext.gif")
+            sFileName3 = New Bitmap(AppPath & "/MenuNext_Pressed.gif")
         ElseIf Curr_Skin = 1 Then
-            sFileName2 = New Bitmap(AppPath & "\MenuNext1.gif")
-            sFileName3 = New Bitmap(AppPath & "\MenuNext_Pressed1.gif")
+            sFileName2 = New Bitmap(AppPath & "/MenuNext1.gif")
+            sFileName3 = New Bitmap(AppPath & "/MenuNext_Pressed1.gif")
         End If
 
         int_height = 50

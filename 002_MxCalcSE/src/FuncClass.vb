@@ -487,6 +487,7 @@ Public Class FuncClass
             If CType(Mid(strserial, (Len(strserial) - 3), 2), Integer) = 99 Then
                 App_State = 2
                 obj_main1 = New MxCalcSE()
+                Fit_WorkArea(obj_main1)
                 Application.Run(obj_main1)
             End If
         Else
@@ -494,7 +495,7 @@ Public Class FuncClass
             ' gets +10 so it is always two digits, giving 19 characters whose counter field at
             ' Len-3 starts at 00.
             If Len(strserial) < 15 Then
-                strserial = "13100" & CType(Month(Date.Today) + 10, String) & CType(Day(Date.Today) + 10, String) & CType(Month(Date.Today) + 10, String) & CType(Second(Date.Now) + 10, String) & CType(Hour(Date.Now) + 10, String) & "00" & CType(Minute(Date.Now) + 10, String)
+                strserial = "13100" & CType(Month(Date.Today) + 10, String) & CType(DateAndTime.Day(Date.Today) + 10, String) & CType(Month(Date.Today) + 10, String) & CType(Second(Date.Now) + 10, String) & CType(Hour(Date.Now) + 10, String) & "00" & CType(Minute(Date.Now) + 10, String)
                 count = "0"
                 strdbPath = AppPath()
                 result = registry.CreateValueString("dorsaTor", "MXSerial31", strserial)
@@ -518,6 +519,7 @@ Public Class FuncClass
             If CType(Get_Set_Count(), Integer) < 16 And CType(Mid(strserial, (Len(strserial) - 3), 2), Integer) < 16 Then
                 App_State = 0
                 obj_main1 = New MxCalcSE()
+                Fit_WorkArea(obj_main1)
                 Application.Run(obj_main1)
             Else
                 App_State = 1
@@ -534,6 +536,7 @@ Public Class FuncClass
     Public Shared Sub mnu_Currency_Click()
         Category = 8
         obj_Currency = New Webmoney()
+        Fit_WorkArea(obj_Currency)
         obj_Currency.Show()
     End Sub
 
@@ -550,6 +553,7 @@ Public Class FuncClass
     Public Shared Sub mnu_Solver_Click()
         Category = 9
         obj_Solver = New Equation_Solver()
+        Fit_WorkArea(obj_Solver)
         obj_Solver.Show()
     End Sub
 
@@ -576,6 +580,7 @@ Public Class FuncClass
     Public Shared Sub mnu_DateTime_Click()
         Category = 10
         obj_DateTime = New Date_Time()
+        Fit_WorkArea(obj_DateTime)
         obj_DateTime.Show()
     End Sub
 End Class

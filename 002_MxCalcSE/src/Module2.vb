@@ -213,10 +213,29 @@ Module Module2
     End Function
 
     Public Function AppPath() As String
-        ' CodeBase is the path of the running assembly, and GetDirectoryName strips the file name
-        ' from it.
-        Return System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase.ToString)
+        ' Location is the file path of the running assembly, and GetDirectoryName strips the file
+        ' name from it.
+        Return System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
     End Function
+
+    ''' <summary>
+    ''' Does what the device shell does to a top-level form before its Load: gives it the screen's
+    ''' work area with no border, 240x294 on a portrait screen, 320x214 on a landscape one and
+    ''' 240x240 on a square one. The keypad forms lay out their keys only at these sizes.
+    ''' </summary>
+    Public Sub Fit_WorkArea(ByVal frm As Form)
+        Dim scr As Rectangle = Screen.PrimaryScreen.Bounds
+        frm.FormBorderStyle = FormBorderStyle.None
+        frm.StartPosition = FormStartPosition.Manual
+        frm.Location = Screen.PrimaryScreen.WorkingArea.Location
+        If scr.Width > scr.Height Then
+            frm.Size = New Size(320, 214)
+        ElseIf scr.Width < scr.Height Then
+            frm.Size = New Size(240, 294)
+        Else
+            frm.Size = New Size(240, 240)
+        End If
+    End Sub
 
     ''' <summary>
     ''' Keeps only ASCII digits and letters, so "ab-12 C" becomes "ab12C". An empty string or
@@ -284,6 +303,7 @@ Module Module2
     ''' Field order must match the native PROCESS_INFORMATION layout (process handle, thread handle,
     ''' process ID, thread ID), because CreateProcess writes these fields in place.
     ''' </summary>
+    <StructLayout(LayoutKind.Sequential)> _
     Public Class ProcessInfo
         Public hProcess As IntPtr
         Public hThread As IntPtr

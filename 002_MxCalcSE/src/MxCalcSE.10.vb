@@ -478,8 +478,8 @@ Partial Public Class MxCalcSE
 
 
         If Curr_Skin = 0 Then
-            ImgPath = AppPath() & "\Function.gif"
-            ImgPath1 = AppPath() & "\FunctionPressed.gif"
+            ImgPath = AppPath() & "/Function.gif"
+            ImgPath1 = AppPath() & "/FunctionPressed.gif"
             ImgBmp = New Bitmap(ImgPath)
 
             PressBmp = New Bitmap(ImgPath1)
@@ -487,8 +487,8 @@ Partial Public Class MxCalcSE
             Me.C1FlexGrid3.Styles.EmptyArea.BackColor = Color.FromArgb(82, 118, 135)
 
         ElseIf Curr_Skin = 1 Then
-            ImgPath = AppPath() & "\Function1.gif"
-            ImgPath1 = AppPath() & "\FunctionPressed1.gif"
+            ImgPath = AppPath() & "/Function1.gif"
+            ImgPath1 = AppPath() & "/FunctionPressed1.gif"
             ImgBmp = New Bitmap(ImgPath)
             PressBmp = New Bitmap(ImgPath1)
             PnlStatistics.BackColor = Color.FromArgb(128, 128, 128)

@@ -238,11 +238,11 @@ Partial Public Class MxCalcSE
         Dim btn_Normal, btn_Pressed As Bitmap
         ' Only skins 0 and 1 have button images; the GIFs are read from files in AppPath().
         If Curr_Skin = 0 Then
-            btn_Normal = New Bitmap(AppPath() & "\Function.gif")
-            btn_Pressed = New Bitmap(AppPath() & "\FunctionPressed.gif")
+            btn_Normal = New Bitmap(AppPath() & "/Function.gif")
+            btn_Pressed = New Bitmap(AppPath() & "/FunctionPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            btn_Normal = New Bitmap(AppPath() & "\Function1.gif")
-            btn_Pressed = New Bitmap(AppPath() & "\FunctionPressed1.gif")
+            btn_Normal = New Bitmap(AppPath() & "/Function1.gif")
+            btn_Pressed = New Bitmap(AppPath() & "/FunctionPressed1.gif")
         End If
 
         ' The array gets ten elements, 0 to 9: buttons 0 to 6 go on Panel3 and 7 to 9 on
@@ -290,11 +290,11 @@ Partial Public Class MxCalcSE
         Unitbtn(2).PressedImage = Copy(btn_Pressed, 163, 444)
         ' Buttons 3 onward take their images from a different pair of bitmaps than buttons 0 to 2.
         If Curr_Skin = 0 Then
-            btn_Normal = New Bitmap(AppPath() & "\MxCalc_Potrait.gif")
-            btn_Pressed = New Bitmap(AppPath() & "\MxCalc_PotraitPressed.gif")
+            btn_Normal = New Bitmap(AppPath() & "/MxCalc_Potrait.gif")
+            btn_Pressed = New Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            btn_Normal = New Bitmap(AppPath() & "\MxCalc_Potrait1.gif")
-            btn_Pressed = New Bitmap(AppPath() & "\MxCalc_PotraitPressed1.gif")
+            btn_Normal = New Bitmap(AppPath() & "/MxCalc_Potrait1.gif")
+            btn_Pressed = New Bitmap(AppPath() & "/MxCalc_PotraitPressed1.gif")
         End If
         int_Height = 26
         int_Width = 45
@@ -607,6 +607,103 @@ Partial Public Class MxCalcSE
             ' On any failure the list is just closed, leaving earlier labels and factors as they
             ' were.
             lst_From_To.Visible = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Reads a factor of the unit table, written with "." as the decimal mark, through the
+    ''' expression parser, as Webmoney.return_value reads a rate.
+    ''' </summary>
+    Public Function return_value(ByVal val As String, ByVal angle As Integer) As Double
+        MyParser.gObjectType = ""
+        Dim ucParse As Object = MyParser.ParseExpression(val.Replace(".", decimalSeparator), angle)
+        Dim et As wDouble = DirectCast(ucParse, wDouble)
+        Return et.value
+    End Function
+
+    ''' <summary>
+    ''' True means do not convert: a unit is not chosen yet, or the box To_Fact converts from
+    ''' (btn_1 = txt_From, btn_2 = txt_To) holds no number, e.g. "" or a half typed "1E".
+    ''' </summary>
+    Public Function calc() As Boolean
+        If lbl_From.Text = "" Or lbl_To.Text = "" Then Return True
+        If To_Fact = To_Unit.btn_1 Then Return Not IsNumeric(txt_From.Text)
+        Return Not IsNumeric(txt_To.Text)
+    End Function
+
+    ''' <summary>
+    ''' Converts the box To_Fact names into the other one. Factor(0) and Factor(1) are the base
+    ''' units in one From unit and one To unit, so 1000 m (1) gives 1000 * 1 / 1000 = 1 km (1000).
+    ''' While the result is written, bool_set is up and txtchange names the box written (1 =
+    ''' txt_From, 2 = txt_To), so that box's TextChanged does not convert it back.
+    ''' </summary>
+    Public Sub Calculate_Value()
+        bool_set = True
+        Try
+            If To_Fact = To_Unit.btn_1 Then
+                txtchange = 2
+                txt_To.Text = Show_Label(CStr(CDbl(txt_From.Text) * Factor(0) / Factor(1)))
+            Else
+                txtchange = 1
+                txt_From.Text = Show_Label(CStr(CDbl(txt_To.Text) * Factor(1) / Factor(0)))
+            End If
+        Finally
+            bool_set = False
+            txtchange = 0
+        End Try
+    End Sub
+
+    Private Sub txt_From_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_From.TextChanged
+        If bool_set And txtchange = 1 Then Exit Sub
+        To_Fact = To_Unit.btn_1
+        If Not calc() Then Call Calculate_Value()
+    End Sub
+
+    Private Sub txt_To_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_To.TextChanged
+        If bool_set And txtchange = 2 Then Exit Sub
+        To_Fact = To_Unit.btn_2
+        If Not calc() Then Call Calculate_Value()
+    End Sub
+
+    Private Sub Panel3_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel3.Paint
+        Try
+            Dim pen1 As New Pen(Color.FromArgb(197, 240, 123))
+            With e.Graphics
+                ' Two nested outlines around the property name give a 2-pixel frame.
+                .DrawRectangle(pen1, lbl_Property.Left - 2, lbl_Property.Top - 2, lbl_Property.Width + 3, lbl_Property.Height + 3)
+                .DrawRectangle(pen1, lbl_Property.Left - 1, lbl_Property.Top - 1, lbl_Property.Width + 1, lbl_Property.Height + 1)
+                pen1.Color = Color.White
+                ' Double white line along the bottom edge of the panel.
+                .DrawLine(pen1, 0, Panel3.Height - 2, Panel3.Width, Panel3.Height - 2)
+                .DrawLine(pen1, 0, Panel3.Height - 1, Panel3.Width, Panel3.Height - 1)
+            End With
+            pen1.Dispose()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Preferences calls this when the skin changed: the keys, the menu and the function keys of
+    ''' the mode are cut again from the new skin's files, and the form and its panels take the
+    ''' skin's colour, as Load, Load_buttons and the mode routines did. Modes 8 to 10 and 12 are
+    ''' other screens, so Set_Display is not run for them. The unit converter, tip and statistics
+    ''' buttons keep the images they were built with.
+    ''' </summary>
+    Public Sub Reload_Skin()
+        Try
+            If Device_Type = 1 Then
+                Load_Images()
+            ElseIf Device_Type = 2 Then
+                Square()
+            End If
+            Apply_FormStyle()
+            If bool_Menu Then Load_buttons()
+            If Category <> 8 And Category <> 9 And Category <> 10 And Category <> 12 Then Set_Display()
+            Panel3.BackColor = Me.BackColor
+            Pnl_Tip.BackColor = Me.BackColor
+            PnlStatistics.BackColor = Me.BackColor
+            If bool_Unit Then Panel_Unit.BackColor = Me.BackColor
+        Catch ex As Exception
         End Try
     End Sub
 End Class

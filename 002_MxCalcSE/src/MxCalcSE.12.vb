@@ -191,6 +191,21 @@ Partial Public Class MxCalcSE
         End Try
     End Sub
     ''' <summary>
+    ''' Reads back the settings Save_Data writes.
+    ''' </summary>
+    Private Sub Load_Data()
+        Category = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "category")
+        Angle_Type = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "angletype")
+        Dec_Type = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "dectype")
+        DecP = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "decp")
+        Curr_index = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "currindex")
+        tbase = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "base")
+        tbit = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "bit")
+        Pref_DateTime = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "datetimeformat")
+        Pref_Sound = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "sound")
+        curr_mem = clsXML.Read_XML("\MxCalcData.xml", "OTHERS", "curr_mem")
+    End Sub
+    ''' <summary>
     ''' Writes the settings shared by all modes, including the single curr_mem index.
     ''' </summary>
     Private Sub Save_Data()
@@ -254,6 +269,22 @@ Partial Public Class MxCalcSE
         Category = 0 'reset category
         Save_Data_byCategory()
         Application.Exit()
+    End Sub
+
+    ''' <summary>
+    ''' After an orientation change the shell resizes the form: once loaded, at the Device_Type 1
+    ''' sizes, the keys are laid out again for the screen, and the mode's function keys with them
+    ''' while the form is shown (hidden, another window such as the currency one has its place).
+    ''' </summary>
+    Private Sub MxCalcSE_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Try
+            If Not bool_Intialize Then Exit Sub
+            If (Me.Height = 294 And Me.Width = 240) Or (Me.Height = 214 And Me.Width = 320) Then
+                Load_Images()
+                If Me.Visible Then Set_Display()
+            End If
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>

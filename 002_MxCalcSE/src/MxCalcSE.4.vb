@@ -48,7 +48,7 @@ Partial Public Class MxCalcSE
             txtVal.Height = 41
             bool_EqSolve = True
             Set_Display()
-            If App_State = AppState.Demo Then
+            If App_State = Reg_State.Evaluation Then
                 ' For example, if Get_Set_Count gives 3, this shows 15 - (3 - 1) = 13 uses left.
                 MsgBox("Evaluation Version will Expire After " & 15 - CInt(CDbl(func.Get_Set_Count) - 1) & " Uses. Please Register")
             End If

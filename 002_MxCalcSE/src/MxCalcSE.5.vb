@@ -128,11 +128,11 @@ Partial Public Class MxCalcSE
 		Dim str As String
 		
 		If Curr_Skin = 0 Then
-			bmp = New Bitmap(AppPath() & "\Menu.gif")
-			bmp1 = New Bitmap(AppPath() & "\Menu_Pressed.gif")
+			bmp = New Bitmap(AppPath() & "/Menu.gif")
+			bmp1 = New Bitmap(AppPath() & "/Menu_Pressed.gif")
 		ElseIf Curr_Skin = 1 Then
-			bmp = New Bitmap(AppPath() & "\Menu1.gif")
-			bmp1 = New Bitmap(AppPath() & "\Menu_Pressed1.gif")
+			bmp = New Bitmap(AppPath() & "/Menu1.gif")
+			bmp1 = New Bitmap(AppPath() & "/Menu_Pressed1.gif")
 		End If
 			
 			
@@ -190,11 +190,11 @@ Partial Public Class MxCalcSE
 		Menubtn(11).PressedImage = Copy(bmp1, x, y)
 		
 		If Curr_Skin = 0 Then
-			bmp = New Bitmap(AppPath() & "\MenuNext.gif")
-			bmp1 = New Bitmap(AppPath() & "\MenuNext_Pressed.gif")
+			bmp = New Bitmap(AppPath() & "/MenuNext.gif")
+			bmp1 = New Bitmap(AppPath() & "/MenuNext_Pressed.gif")
 		ElseIf Curr_Skin = 1 Then
-			bmp = New Bitmap(AppPath() & "\MenuNext1.gif")
-			bmp1 = New Bitmap(AppPath() & "\MenuNext_Pressed1.gif")
+			bmp = New Bitmap(AppPath() & "/MenuNext1.gif")
+			bmp1 = New Bitmap(AppPath() & "/MenuNext_Pressed1.gif")
 		End If
 		
 		int_Height = 50
@@ -447,11 +447,11 @@ Partial Public Class MxCalcSE
 		Dim bmp, bmp1 As Bitmap
 		
 		If Curr_Skin = 0 Then
-			bmp = New Bitmap(AppPath() & "\Function.gif")
-			bmp1 = New Bitmap(AppPath() & "\FunctionPressed.gif")
+			bmp = New Bitmap(AppPath() & "/Function.gif")
+			bmp1 = New Bitmap(AppPath() & "/FunctionPressed.gif")
 		ElseIf Curr_Skin = 1 Then
-			bmp = New Bitmap(AppPath() & "\Function1.gif")
-			bmp1 = New Bitmap(AppPath() & "\FunctionPressed1.gif")
+			bmp = New Bitmap(AppPath() & "/Function1.gif")
+			bmp1 = New Bitmap(AppPath() & "/FunctionPressed1.gif")
 		End If
 		
 		x = _x : y = _y
@@ -490,11 +490,11 @@ Partial Public Class MxCalcSE
 		Dim bmp, bmp1 As Bitmap
 		
 		If Curr_Skin = 0 Then
-			bmp = New Bitmap(AppPath() & "\Function.gif")
-			bmp1 = New Bitmap(AppPath() & "\FunctionPressed.gif")
+			bmp = New Bitmap(AppPath() & "/Function.gif")
+			bmp1 = New Bitmap(AppPath() & "/FunctionPressed.gif")
 		ElseIf Curr_Skin = 1 Then
-			bmp = New Bitmap(AppPath() & "\Function1.gif")
-			bmp1 = New Bitmap(AppPath() & "\FunctionPressed1.gif")
+			bmp = New Bitmap(AppPath() & "/Function1.gif")
+			bmp1 = New Bitmap(AppPath() & "/FunctionPressed1.gif")
 		End If
 		
 		x = _x : y = _y
@@ -530,11 +530,11 @@ Partial Public Class MxCalcSE
 		Dim i, x, y As Integer
 		Try
 			If Curr_Skin = 0 Then
-				bmp = New Bitmap(AppPath() & "\SquareNormal.gif")
-				bmp1 = New Bitmap(AppPath() & "\SquarePressed.gif")
+				bmp = New Bitmap(AppPath() & "/SquareNormal.gif")
+				bmp1 = New Bitmap(AppPath() & "/SquarePressed.gif")
 			ElseIf Curr_Skin = 1 Then
-				bmp = New Bitmap(AppPath() & "\SquareNormal1.gif")
-				bmp1 = New Bitmap(AppPath() & "\SquarePressed1.gif")
+				bmp = New Bitmap(AppPath() & "/SquareNormal1.gif")
+				bmp1 = New Bitmap(AppPath() & "/SquarePressed1.gif")
 			End If
 			
 			int_Height = 26

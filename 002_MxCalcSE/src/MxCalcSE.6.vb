@@ -11,11 +11,11 @@ Partial Public Class MxCalcSE
             ' Skins 0 and 1 are the only ones with images. If either skin file is missing, the
             ' Bitmap constructor throws and the empty Catch skips the rest of the layout.
             If Curr_Skin = 0 Then
-                bitmap1 = New Bitmap(AppPath() & "\MxCalc_Potrait.gif")
-                cpybitmap1 = New Bitmap(AppPath() & "\MxCalc_PotraitPressed.gif")
+                bitmap1 = New Bitmap(AppPath() & "/MxCalc_Potrait.gif")
+                cpybitmap1 = New Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
             ElseIf Curr_Skin = 1 Then
-                bitmap1 = New Bitmap(AppPath() & "\MxCalc_Potrait1.gif")
-                cpybitmap1 = New Bitmap(AppPath() & "\MxCalc_PotraitPressed1.gif")
+                bitmap1 = New Bitmap(AppPath() & "/MxCalc_Potrait1.gif")
+                cpybitmap1 = New Bitmap(AppPath() & "/MxCalc_PotraitPressed1.gif")
             End If
 
             Dim int_Left As Integer
@@ -117,11 +117,11 @@ Partial Public Class MxCalcSE
             Dim bitmap1 As Bitmap
             Dim cpybitmap1 As Bitmap
             If Curr_Skin = 0 Then
-                bitmap1 = New Bitmap(AppPath() & "\LandScape_Normal.gif")
-                cpybitmap1 = New Bitmap(AppPath() & "\LandScape_Pressed.gif")
+                bitmap1 = New Bitmap(AppPath() & "/LandScape_Normal.gif")
+                cpybitmap1 = New Bitmap(AppPath() & "/LandScape_Pressed.gif")
             ElseIf Curr_Skin = 1 Then
-                bitmap1 = New Bitmap(AppPath() & "\LandScape_Normal1.gif")
-                cpybitmap1 = New Bitmap(AppPath() & "\LandScape_Pressed1.gif")
+                bitmap1 = New Bitmap(AppPath() & "/LandScape_Normal1.gif")
+                cpybitmap1 = New Bitmap(AppPath() & "/LandScape_Pressed1.gif")
             End If
 
             Dim int_Left As Integer

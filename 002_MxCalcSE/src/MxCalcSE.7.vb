@@ -456,6 +456,47 @@ Partial Public Class MxCalcSE
         Catch ex As Exception
         End Try
     End Sub
+    ''' <summary>
+    ''' Shows the argument list of the call still open before the caret in Pic_TipTxt, with the
+    ''' argument being typed in bold; hides it when there is none.
+    ''' </summary>
+    Private Sub Show_Tip()
+        Dim entry As String = txtVal.Text.Substring(0, txtVal.SelectionStart)
+        parse_tip.ParseTip(entry)
+        str_Tip = parse_tip.ArgumentList
+        str_High = parse_tip.HightlightArgument
+        If str_Tip = "" Then
+            Pic_TipTxt.Visible = False
+            Exit Sub
+        End If
+        ' The list is drawn in three parts: up to the highlighted argument, the argument, the rest.
+        ' The argument is found between the separators after "(", so "pv" is not matched in "fv".
+        Dim parts() As String = {str_Tip, "", ""}
+        Dim pos As Integer = str_Tip.IndexOf("(") + 1
+        For Each arg As String In str_Tip.Substring(pos).TrimEnd(")"c).Split(","c)
+            If str_High <> "" And Trim(arg) = str_High Then
+                pos += arg.IndexOf(str_High)
+                parts = New String() {str_Tip.Substring(0, pos), str_High, str_Tip.Substring(pos + str_High.Length)}
+                Exit For
+            End If
+            pos += arg.Length + 1
+        Next
+        Dim bmp As New Bitmap(Pic_TipTxt.Width, Pic_TipTxt.Height)
+        Dim g As Graphics = Graphics.FromImage(bmp)
+        Dim fnt() As Font = {Pic_TipTxt.Font, New Font(Pic_TipTxt.Font, FontStyle.Bold), Pic_TipTxt.Font}
+        Dim x As Single = 1
+        g.Clear(Color.LightYellow)
+        For i As Integer = 0 To 2
+            g.DrawString(parts(i), fnt(i), Brushes.Black, x, 1, StringFormat.GenericTypographic)
+            x += g.MeasureString(parts(i), fnt(i), PointF.Empty, StringFormat.GenericTypographic).Width
+        Next
+        g.DrawRectangle(Pens.Black, 0, 0, bmp.Width - 1, bmp.Height - 1)
+        g.Dispose()
+        If Not Pic_TipTxt.Image Is Nothing Then Pic_TipTxt.Image.Dispose()
+        Pic_TipTxt.Image = bmp
+        Pic_TipTxt.Visible = True
+        Pic_TipTxt.BringToFront()
+    End Sub
     Private Sub Populate_DisplayValues()
         Select Case Category
             Case 1, 2, 3

@@ -481,11 +481,11 @@ Partial Public Class MxCalcSE
         Dim bmp1 As Bitmap
         Dim bmp2 As Bitmap
         If Curr_Skin = 0 Then
-            bmp1 = New Bitmap(AppPath() & "\MxCalc_Potrait.gif")
-            bmp2 = New Bitmap(AppPath() & "\MxCalc_PotraitPressed.gif")
+            bmp1 = New Bitmap(AppPath() & "/MxCalc_Potrait.gif")
+            bmp2 = New Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
         ElseIf Curr_Skin = 1 Then
-            bmp1 = New Bitmap(AppPath() & "\MxCalc_Potrait1.gif")
-            bmp2 = New Bitmap(AppPath() & "\MxCalc_PotraitPressed1.gif")
+            bmp1 = New Bitmap(AppPath() & "/MxCalc_Potrait1.gif")
+            bmp2 = New Bitmap(AppPath() & "/MxCalc_PotraitPressed1.gif")
         End If
         Tipbtn(0).Visible = True
         Tipbtn(0).Text = "Tip_Menu"
@@ -496,11 +496,11 @@ Partial Public Class MxCalcSE
 
 
         If Curr_Skin = 0 Then
-            bmp1 = New Bitmap(AppPath() & "\Function.gif")
-            bmp2 = New Bitmap(AppPath() & "\FunctionPressed.gif")
+            bmp1 = New Bitmap(AppPath() & "/Function.gif")
+            bmp2 = New Bitmap(AppPath() & "/FunctionPressed.gif")
         Else
-            bmp1 = New Bitmap(AppPath() & "\Function1.gif")
-            bmp2 = New Bitmap(AppPath() & "\FunctionPressed1.gif")
+            bmp1 = New Bitmap(AppPath() & "/Function1.gif")
+            bmp2 = New Bitmap(AppPath() & "/FunctionPressed1.gif")
         End If
 
         int_Height = 26

@@ -165,9 +165,9 @@ Partial Public Class Webmoney
             updt_time = Now()
             updt_time = updt_time.Replace(vbNullChar, "")
             If updt_time <> "N/A" Then
-                clsXML.Write_XML("\MxCalcData.xml", "Currency", "updatetime", DateTime.Parse(updt_time).ToString(New System.Globalization.CultureInfo("en-US")))
+                clsXML.Write_XML("\MxCalcData.xml", "CURRENCY", "updatetime", DateTime.Parse(updt_time).ToString(New System.Globalization.CultureInfo("en-US")))
             Else
-                clsXML.Write_XML("\MxCalcData.xml", "Currency", "updatetime", "N/A")
+                clsXML.Write_XML("\MxCalcData.xml", "CURRENCY", "updatetime", "N/A")
             End If
 
             lbldate.Text = updt_time
@@ -452,11 +452,11 @@ Partial Public Class Webmoney
         Dim positionarr_y, positionarr_x As Integer
         Dim Y, X As Integer
         If Curr_Skin = 0 Then
-            img_Btn = New Bitmap(AppPath() & "\Function.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\FunctionPressed.gif")
+            img_Btn = New Bitmap(AppPath() & "/Function.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/FunctionPressed.gif")
         Else
-            img_Btn = New Bitmap(AppPath() & "\Function1.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\FunctionPressed1.gif")
+            img_Btn = New Bitmap(AppPath() & "/Function1.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/FunctionPressed1.gif")
         End If
 
         ReDim btn_Keypad(15)
@@ -520,11 +520,11 @@ Partial Public Class Webmoney
             positionarr_x = positionarr_x + 39
         Next
         If Curr_Skin = 0 Then
-            img_Btn = New Bitmap(AppPath() & "\MxCalc_Potrait.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\MxCalc_PotraitPressed.gif")
+            img_Btn = New Bitmap(AppPath() & "/MxCalc_Potrait.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
         Else
-            img_Btn = New Bitmap(AppPath() & "\MxCalc_Potrait1.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\MxCalc_PotraitPressed1.gif")
+            img_Btn = New Bitmap(AppPath() & "/MxCalc_Potrait1.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/MxCalc_PotraitPressed1.gif")
         End If
         int_height = 26
         int_width = 73
@@ -1324,11 +1324,11 @@ Partial Public Class Webmoney
         Dim img_Btn As Bitmap
         Dim img_Btn_pressed As Bitmap
         If Curr_Skin = 0 Then
-            img_Btn = New Bitmap(AppPath() & "\Menu.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\Menu_Pressed.gif")
+            img_Btn = New Bitmap(AppPath() & "/Menu.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/Menu_Pressed.gif")
         Elseif Curr_Skin = 1 Then
-            img_Btn = New Bitmap(AppPath() & "\Menu1.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\Menu_Pressed1.gif")
+            img_Btn = New Bitmap(AppPath() & "/Menu1.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/Menu_Pressed1.gif")
         End If
         Me.int_height = 50
         Me.int_width = 77
@@ -1382,11 +1382,11 @@ Partial Public Class Webmoney
         Me.Menubtn(11).BackgroundImage = Me.Copy(img_Btn, X, Y)
         Me.Menubtn(11).PressedImage = Me.Copy(img_Btn_pressed, X, Y)
         If Curr_Skin = 0 Then
-            img_Btn = New Bitmap(AppPath() & "\MenuNext.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\MenuNext_Pressed.gif")
+            img_Btn = New Bitmap(AppPath() & "/MenuNext.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/MenuNext_Pressed.gif")
         ElseIf Curr_Skin = 1 Then
-            img_Btn = New Bitmap(AppPath() & "\MenuNext1.gif")
-            img_Btn_pressed = New Bitmap(AppPath() & "\MenuNext_Pressed1.gif")
+            img_Btn = New Bitmap(AppPath() & "/MenuNext1.gif")
+            img_Btn_pressed = New Bitmap(AppPath() & "/MenuNext_Pressed1.gif")
         End If
         Me.int_height = 50
         Me.int_width = 77

@@ -307,3 +307,12 @@ Public Class cls_Date
         End Try
     End Function
 End Class
+''' <summary>
+''' The unit of a duration: the index that Intreval_Calc, Time_Diff and Date_Diff take.
+''' </summary>
+Public Enum ReferencedDurationUnits
+    Days = 0
+    Hours = 1
+    Minutes = 2
+    Seconds = 3
+End Enum

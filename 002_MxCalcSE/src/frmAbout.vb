@@ -39,7 +39,7 @@ Public Class frmAbout
         End If
         ' The serial shown is the stored registry value passed through Return_String, not the raw
         ' stored text.
-        registry.GetStringValue("CYVELORTech", "MXSerial31", strserial)
+        registry.GetStringValue("dorsaTor", "MXSerial31", strserial)
         Me.txtserialz.Text = Return_String(strserial)
     End Sub
     Private Sub Panel5_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)

@@ -95,7 +95,7 @@ Public Class frmLicense
             Dim Compcode10 As String
 
             Call sound_play()
-            registry.GetStringValue("CYVELORTech", "MXSerial31", strserial)
+            registry.GetStringValue("dorsaTor", "MXSerial31", strserial)
             strserial = Return_String(strserial)
             strserial = Mid(strserial, 1, Len(strserial) - 4) + "89" + Mid(strserial, Len(strserial) - 1, 2)
             For i = 1 To Len(strserial)
@@ -132,15 +132,16 @@ Public Class frmLicense
                 Exit Sub
             End If
 
-            result = registry.SetValueString("CYVELORTech", "MXCnt31", "C0DElNSTALED")
-            registry.GetStringValue("CYVELORTech", "MXSerial31", strserial)
+            result = registry.SetValueString("dorsaTor", "MXCnt31", "C0DElNSTALED")
+            registry.GetStringValue("dorsaTor", "MXSerial31", strserial)
             strserial = Return_String(strserial)
             strserial = Mid(strserial, 1, Len(strserial) - 4) + "99" + Mid(strserial, Len(strserial) - 1, 2)
-            result = registry.SetValueString("CYVELORTech", "MXSerial31", strserial)
+            result = registry.SetValueString("dorsaTor", "MXSerial31", strserial)
 
             App_State = 2
             If obj_main1 Is Nothing Or App_State = 1 Then
                 obj_main1 = New MxCalcSE()
+                Fit_WorkArea(obj_main1)
             End If
 
             obj_lic.SendToBack()
@@ -203,8 +204,8 @@ Public Class frmLicense
             End If
 
             Me.cmdKey.Focus()
-            registry.GetStringValue("CYVELORTech", "MXCnt31", evalcount)
-            registry.GetStringValue("CYVELORTech", "MXSerial31", strserial)
+            registry.GetStringValue("dorsaTor", "MXCnt31", evalcount)
+            registry.GetStringValue("dorsaTor", "MXSerial31", strserial)
             registry.GetStringValue("ControlPanel\Owner", "Owner", OwnerName)
             If OwnerName = Nothing Then
                 registry.GetStringValue("ControlPanel\Owner", "Name", OwnerName)

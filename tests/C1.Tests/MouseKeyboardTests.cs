@@ -67,7 +67,7 @@ namespace C1.Tests
 			grid.BeforeResizeColumn += (s, e) => e.Cancel = true;
 			grid.AfterResizeColumn += (s, e) => after++;
 			grid.Drag(149, 8, 169, 8);
-			Assert.Equal(75, grid.Cols[1].Width);
+			Assert.Equal(75, grid.Cols[1].WidthDisplay);
 			Assert.Equal(1, after);
 		}
 

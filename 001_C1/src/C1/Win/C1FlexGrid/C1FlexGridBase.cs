@@ -4119,6 +4119,22 @@ namespace C1.Win.C1FlexGrid
 			_shift = e.Shift;
 		}
 		/// <summary>
+		/// Keeps the cursor keys, and Tab when <see cref="KeyActionTab"/> moves, for the grid
+		/// instead of moving the focus.
+		/// </summary>
+		protected override bool IsInputKey(Keys keyData)
+		{
+			switch (keyData & Keys.KeyCode)
+			{
+				case Keys.Up: case Keys.Down: case Keys.Left: case Keys.Right:
+				case Keys.PageUp: case Keys.PageDown: case Keys.Home: case Keys.End:
+					return true;
+				case Keys.Tab:
+					return KeyActionTab != KeyActionEnum.None;
+			}
+			return base.IsInputKey(keyData);
+		}
+		/// <summary>
 		/// Raises the <see cref="Control.KeyDown"/> event.
 		/// </summary>
 		protected override void OnKeyDown(KeyEventArgs e)

@@ -94,7 +94,7 @@ namespace C1.Win.C1FlexGrid
 		protected override void OnTextChanged(EventArgs e)
 		{
 			base.OnTextChanged(e);
-			if (_handler._editor == this && !IsUpdating())
+			if (Visible && _handler._editor == this && !IsUpdating())
 				_handler._view.OnChangeEdit();
 		}
 		protected override void OnDropDown(EventArgs e)

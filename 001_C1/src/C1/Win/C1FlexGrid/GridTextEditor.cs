@@ -26,12 +26,14 @@ namespace C1.Win.C1FlexGrid
 		// a printable key replaces the content (caret after it), any other keeps it selected
 		public void StartEditing(int row, int col, char key)
 		{
-			bool typed = !char.IsControl(key);
-			Show(typed ? key.ToString() : Util.Types.ToString(_handler._view.GetData(row, col)));
-			if (typed)
-				Select(EditPosition(1), 0);
-			else
+			Show(Util.Types.ToString(_handler._view.GetData(row, col)));
+			if (char.IsControl(key))
+			{
 				SelectAll();
+				return;
+			}
+			Text = key.ToString();
+			Select(EditPosition(1), 0);
 		}
 		// the mouse keeps the content, selected on a double-click, else with the caret at its end
 		public void StartEditing(int row, int col, Point pt, bool dblClick)
@@ -77,11 +79,11 @@ namespace C1.Win.C1FlexGrid
 			_handler.OnEditorKeyUp(e);
 			if (!e.Handled) base.OnKeyUp(e);
 		}
-		// one ChangeEdit per edit: not while the mask rewrites the text
+		// one ChangeEdit per edit once shown: not while the mask rewrites the text
 		protected override void OnTextChanged(EventArgs e)
 		{
 			base.OnTextChanged(e);
-			if (_handler._editor == this && !IsUpdating())
+			if (Visible && _handler._editor == this && !IsUpdating())
 				_handler._view.OnChangeEdit();
 		}
 		protected override void OnLeave(EventArgs e)
