@@ -116,6 +116,9 @@ namespace C1.Win.C1FlexGrid
 					return;
 				}
 			}
+			// Enter with an action has moved the cursor in OnKeyDown: its character opens no editor
+			if (c == '\r' && _actionEnter != KeyActionEnum.None)
+				return;
 			e.Handled = _view.StartEditing(_view.Row, _view.Col, c, false);
 		}
 
