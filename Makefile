@@ -9,11 +9,13 @@ export MONO_IOMAP = all
 build:
 	dotnet build tests/C1.Tests/C1.Tests.csproj
 	dotnet build tests/MxCalcSE.Tests/MxCalcSE.Tests.vbproj
+	gcc -shared -fPIC -o $(APP)/libcoredll.so stubs/coredll/coredll.c -lX11 && cp $(APP)/libcoredll.so tests/MxCalcSE.Tests/bin/Debug/net48/
 	dotnet build 001_C1/example/Example.csproj
 
 test: build
-	rm -rf /tmp/mxcalc-registry
-	MONO_REGISTRY_PATH=/tmp/mxcalc-registry xvfb-run -a -s "-screen 0 $(SCREEN)" \
+	rm -rf /tmp/mxcalc-home && mkdir -p /tmp/mxcalc-home
+	# a fresh registry store: Mono keeps the current user's keys under $$HOME/.mono/registry
+	HOME=/tmp/mxcalc-home MONO_REGISTRY_PATH=/tmp/mxcalc-home/registry xvfb-run -a -s "-screen 0 $(SCREEN)" \
 		mono $(RUNNER) tests/C1.Tests/bin/Debug/net48/C1.Tests.dll \
 		tests/MxCalcSE.Tests/bin/Debug/net48/MxCalcSE.Tests.dll -parallel none -noshadow
 

@@ -168,7 +168,7 @@ Public Class Cmb_Matrix
             If CmbMatrix_Contents(i, 1) = "0" And CmbMatrix_Contents(i, 0) <> "Ans" Then
                 ' Grows the result by one element per match and keeps the names already added.
                 ReDim Preserve CmbPopulate_NewMatrix(temp)
-                CmbPopulate_NewMatrix(temp) = CmbMatrix_Contents(i, 0)
+                CmbPopulate_NewMatrix.SetValue(CmbMatrix_Contents(i, 0), temp)
                 temp += 1
             End If
         Next
@@ -183,7 +183,7 @@ Public Class Cmb_Matrix
         For i = 0 To CmbMatrix_Contents.GetUpperBound(0)
             If CmbMatrix_Contents(i, 1) = "1" And CmbMatrix_Contents(i, 0) <> "Ans" Then
                 ReDim Preserve CmbPopulate_ResizeCopy_Matrix(temp)
-                CmbPopulate_ResizeCopy_Matrix(temp) = CmbMatrix_Contents(i, 0)
+                CmbPopulate_ResizeCopy_Matrix.SetValue(CmbMatrix_Contents(i, 0), temp)
                 temp += 1
             End If
         Next
@@ -198,7 +198,7 @@ Public Class Cmb_Matrix
         For i = 0 To CmbMatrix_Contents.GetUpperBound(0)
             If CmbMatrix_Contents(i, 1) = "1" Then
                 ReDim Preserve CmbPopulate_Created_Matrix(temp)
-                CmbPopulate_Created_Matrix(temp) = CmbMatrix_Contents(i, 0)
+                CmbPopulate_Created_Matrix.SetValue(CmbMatrix_Contents(i, 0), temp)
                 temp += 1
             End If
         Next

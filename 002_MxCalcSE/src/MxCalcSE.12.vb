@@ -263,6 +263,10 @@ Partial Public Class MxCalcSE
     End Sub
 
     Private Sub MxCalcSE_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        ' Mono's Application.Exit raises Closing again on this form; that second call does nothing.
+        Static bool_Closing As Boolean
+        If bool_Closing Then Exit Sub
+        bool_Closing = True
         ' Runs before Category is reset, so the category in use is what gets saved.
         Save_Data()
         ' Setting 0 makes Save_Data_byCategory store the last mode's data and clear matrix memory.

@@ -60,16 +60,16 @@ Public Class Preferences
         If bool_SkinChanged Then obj_main1.Reload_Skin()
         Select Case Category
             Case 10
-                If bool_SkinChanged Then Reload_Keys(obj_DateTime)
                 obj_DateTime.Show()
+                If bool_SkinChanged Then Reload_Keys(obj_DateTime, obj_DateTime.Panel_Menu)
             Case 9
-                If bool_SkinChanged Then Reload_Keys(obj_Solver)
                 obj_Solver.Show()
+                If bool_SkinChanged Then Reload_Keys(obj_Solver, obj_Solver.Panel_Menu)
             Case 12
 
             Case 8
-                If bool_SkinChanged Then Reload_Keys(obj_Currency)
                 obj_Currency.Show()
+                If bool_SkinChanged Then Reload_Keys(obj_Currency, obj_Currency.Panel_Menu)
             Case Else
                 If Not Category = 0 Then
                     obj_main1.Show()
@@ -83,12 +83,13 @@ Public Class Preferences
     ''' screen's own Create_Keypad, Create_Menu, apply_style and Load_buttons, which take the
     ''' images and colour of Curr_Skin, in the order its Load uses. Each new key takes the place
     ''' and visibility of the old key with the same Text in the same container, and the old keys
-    ''' and menu panel are removed.
+    ''' and menu panel are removed. The screen must be shown: a hidden screen's keys all read as
+    ''' hidden.
     ''' </summary>
-    Private Sub Reload_Keys(ByVal frm As Object)
+    Private Sub Reload_Keys(ByVal frm As Object, ByVal menu As Panel)
         Dim old_Keys As New ArrayList
-        Find_Keys(frm, frm.Panel_Menu, old_Keys)
-        frm.Controls.Remove(frm.Panel_Menu)
+        Find_Keys(frm, menu, old_Keys)
+        frm.Controls.Remove(menu)
         frm.Create_Keypad()
         frm.Create_Menu()
         If Curr_Skin = 0 Then
@@ -98,7 +99,7 @@ Public Class Preferences
         End If
         frm.Load_buttons()
         Dim new_Keys As New ArrayList
-        Find_Keys(frm, frm.Panel_Menu, new_Keys)
+        Find_Keys(frm, Nothing, new_Keys)
         For Each old_Key As PictureButton In old_Keys
             For Each new_Key As PictureButton In new_Keys
                 If new_Key.Parent Is old_Key.Parent And new_Key.Text = old_Key.Text And Not old_Keys.Contains(new_Key) Then

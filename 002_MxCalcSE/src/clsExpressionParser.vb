@@ -65,6 +65,7 @@ Friend Class clsExpressionParser
         mTokenSymbols(ParserTokens.TOK_SHR) = "rsh"
         mTokenSymbols(ParserTokens.TOK_RTL) = "lrt"
         mTokenSymbols(ParserTokens.TOK_RTR) = "rrt"
+        Randomize() 'rnd() starts at a new place each run
     End Sub
 
     ''' <summary>
@@ -134,7 +135,7 @@ Friend Class clsExpressionParser
                 Case ParserTokens.TOK_AND To ParserTokens.TOK_RTR
                     SkipLastToken()
                     value = Bitwise(token, ToNum(value), ToNum(ParseEXPO()))
-                Case ParserTokens.TOK_OPEN_PARENTHESES
+                Case ParserTokens.TOK_OPEN_PARENTHESES, ParserTokens.TOK_OPEN_PARENTHESES_MATRIX
                     value = Multiply(value, ParseEXPO())
                 Case ParserTokens.TOK_UNKNOWN
                     If Not IsMultiplayer() Then Exit Do
@@ -586,13 +587,12 @@ Friend Class clsExpressionParser
     End Function
 
     ''' <summary>
-    ''' Lookahead only: True when the next text starts a number, a built-in function name or a "["
-    ''' matrix, a value that may follow another with the multiplication sign left out.
+    ''' Lookahead only: True when the next text starts a number or a built-in function name, a value
+    ''' that may follow another with the multiplication sign left out ("(" and "[" are tokens).
     ''' </summary>
     Private Function IsMultiplayer() As Boolean
         Dim nextPosition As Integer = mPosition
         If IsDigit(Mid(mExpression, nextPosition, 1)) Or Mid(mExpression, nextPosition, 1) = decimalSeparator Then Return True
-        If Mid(mExpression, nextPosition, 1) = "[" Then Return True
         If Not IsLetter(Mid(mExpression, nextPosition, 1)) Then Return False
         Do While IsValidSymbolCharacter(Mid(mExpression, nextPosition, 1))
             nextPosition = nextPosition + 1

@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Reflection
 Imports Calc = MxCalcSE.MxCalcSE
 
@@ -8,14 +9,14 @@ Imports Calc = MxCalcSE.MxCalcSE
 Public Class ExpressionTests
     Implements IDisposable
 
+    Private ReadOnly dir As String = Path.GetDirectoryName(GetType(Calc).Assembly.Location)
+    Private ReadOnly saved As String = File.ReadAllText(Path.Combine(dir, "MxCalcData.xml"))
+    Private ReadOnly dialogs As New DialogHelper()
     Private ReadOnly f As Calc
-    Private ReadOnly dismiss As New Timer With {.Interval = 200}
     Private Shared ReadOnly Module2 As Type = GetType(Calc).Assembly.GetType("MxCalcSE.Module2")
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
 
     Public Sub New()
-        AddHandler dismiss.Tick, AddressOf CloseMessageBoxes
-        dismiss.Start()
         ' The device shell gives the form the portrait work area before Load.
         f = New Calc With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Size = New Size(240, 294)}
         f.Show()
@@ -23,18 +24,10 @@ Public Class ExpressionTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        dismiss.Stop()
         f.Dispose()
-    End Sub
-
-    Private Shared Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
-        For Each box As Form In Application.OpenForms
-            If box.GetType().Name = "MessageBoxForm" Then
-                For Each c As Control In box.Controls
-                    If TypeOf c Is Button Then CType(c, Button).PerformClick() : Exit Sub
-                Next
-            End If
-        Next
+        dialogs.Dispose()
+        ' Changing modes saves each mode's entry into the data file.
+        File.WriteAllText(Path.Combine(dir, "MxCalcData.xml"), saved)
     End Sub
 
     Private Shared Property G(ByVal name As String) As Object
@@ -46,19 +39,25 @@ Public Class ExpressionTests
         End Set
     End Property
 
-    Private Function Find(ByVal parent As Control, ByVal name As String) As Control
+    ''' <summary>The form's control of that field name.</summary>
+    Private Function Ctl(ByVal name As String) As Control
+        Return GetType(Calc).GetProperty(name, Flags).GetValue(f)
+    End Function
+
+    ''' <summary>The visible key whose command id is text.</summary>
+    Private Function Find(ByVal parent As Control, ByVal text As String) As Control
         For Each c As Control In parent.Controls
-            If c.Visible And (c.Name = name Or (TypeOf c Is PictureButton And c.Text = name)) Then Return c
-            Dim inner As Control = Find(c, name)
+            If c.Visible And TypeOf c Is PictureButton And c.Text = text Then Return c
+            Dim inner As Control = Find(c, text)
             If inner IsNot Nothing Then Return inner
         Next
         Return Nothing
     End Function
 
-    ''' <summary>Clicks the visible keys (or pictures) named in keys, in order.</summary>
+    ''' <summary>Clicks the visible keys named in keys, in order ("Pic_..." names a picture).</summary>
     Private Sub Press(ByVal keys As String)
         For Each key As String In keys.Split(" "c)
-            Dim c As Control = Find(f, key)
+            Dim c As Control = If(key.StartsWith("Pic_"), Ctl(key), Find(f, key))
             Assert.True(c IsNot Nothing, "no visible key " & key)
             GetType(Control).GetMethod("OnClick", Flags).Invoke(c, New Object() {EventArgs.Empty})
         Next
@@ -76,7 +75,7 @@ Public Class ExpressionTests
     End Function
 
     Private Function Answer() As String
-        Return f.Controls.Find("lbl_Answer", True)(0).Text
+        Return Ctl("lbl_Answer").Text
     End Function
 
     <Theory>
@@ -125,12 +124,12 @@ Public Class ExpressionTests
     Public Sub FunctionHintFollowsTheArgument()
         Mode("Menu_4")
         Press("PV(")
-        Assert.True(f.Controls.Find("Pic_TipTxt", True)(0).Visible)
+        Assert.True(Ctl("Pic_TipTxt").Visible)
         Assert.Equal("pv(rate,nper,pmt,fv,beg/end)", GetType(Calc).GetField("str_Tip", Flags).GetValue(f))
         Press("5 COMMA")
         Assert.Equal("nper", GetType(Calc).GetField("str_High", Flags).GetValue(f))
         Press("1 MID19")
-        Assert.False(f.Controls.Find("Pic_TipTxt", True)(0).Visible)
+        Assert.False(Ctl("Pic_TipTxt").Visible)
     End Sub
 
     <Fact>
@@ -145,8 +144,8 @@ Public Class ExpressionTests
     Public Sub TipFillsBothBoxes()
         Mode("Menu_5")
         Press("2 Tip_Comma 1 5 Tip_Comma 5 0 MID19 =")
-        Assert.Equal("28.75", f.Controls.Find("txt_Percent", True)(0).Text)
-        Assert.Equal("7.5", f.Controls.Find("txt_Person", True)(0).Text)
+        Assert.Equal("28.75", Ctl("txt_Percent").Text)
+        Assert.Equal("7.5", Ctl("txt_Person").Text)
     End Sub
 
     <Theory>
@@ -173,10 +172,10 @@ Public Class ExpressionTests
         b.Create_NewMatrix = New Double(,) {{1, 2}, {0, 1}}
         Mode("Menu_15")
         G("Matrix1") = New Global.MxCalcSE._Matrix() {a, b}
-        f.Controls.Find("txtVal", True)(0).Text = "[A]*2[B]"
+        Ctl("txtVal").Text = "[A]*2[B]"
         Press("=")
         Assert.Equal(New Double(,) {{4, 10}, {8, 22}}, CType(G("Result_Matrix"), Double(,)))
-        Assert.Equal("Size = 2 x 2", f.Controls.Find("lbl_ResultSize", True)(0).Text)
+        Assert.Equal("Size = 2 x 2", Ctl("lbl_ResultSize").Text)
     End Sub
 
     <Theory>
@@ -190,7 +189,7 @@ Public Class ExpressionTests
     <InlineData("1.2.3", "Syntax Error")>
     Public Sub ErrorsShowTheirMessage(ByVal entry As String, ByVal message As String)
         Mode("Menu_0")
-        f.Controls.Find("txtVal", True)(0).Text = entry
+        Ctl("txtVal").Text = entry
         Press("=")
         Assert.Equal("=  " & message, Answer())
     End Sub

@@ -25,16 +25,20 @@ Public Class LicenceTests
     End Function
 
     ''' <summary>
-    ''' Starts the program and returns the window it runs, closed once its message boxes are answered.
+    ''' Starts the program and returns the window it runs, closed once its Load (which ends with a
+    ''' message box) is through: after two ticks in a row with the window up and no message box
+    ''' (a close inside Load stalls Mono's message loop).
     ''' </summary>
     Private Function Start() As Form
-        Dim shown As Form = Nothing
+        Dim shown As Form = Nothing, clear As Integer
         Using closer As New Timer With {.Interval = 200}
             AddHandler closer.Tick, Sub()
                                         shown = Prog(If(Prog("App_State") = 1, "obj_Lic", "obj_main1"))
-                                        If shown.Visible AndAlso Not Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "MessageBoxForm") Then
-                                            closer.Stop()
-                                            shown.Close()
+                                        If shown Is Nothing OrElse shown.IsDisposed OrElse Not shown.Visible OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "MessageBoxForm") Then
+                                            clear = 0
+                                        Else
+                                            clear += 1
+                                            If clear = 2 Then closer.Stop() : shown.Close()
                                         End If
                                     End Sub
             closer.Start()
@@ -71,10 +75,12 @@ Public Class LicenceTests
         End Try
     End Sub
 
+    ''' <summary>The licence window as the menu opens it after a start.</summary>
     <Fact>
     Public Sub AnInvalidKey_IsRefused()
-        Using lic As New frmLicense()
-            lic.Show()
+        Start()
+        FuncClass.mnu_register_Click()
+        Using lic As Form = Prog("obj_Lic")
             Ctl(lic, "txtKey").Text = "not-a-key"
             CType(Ctl(lic, "cmdKey"), Button).PerformClick()
             Assert.Contains("Invalid Key. Please try again.", dialogs.Seen)

@@ -1,0 +1,89 @@
+Imports System.IO
+Imports System.Linq
+
+Public Class PreferencesTests
+    Inherits MainWindowTest
+
+    ''' <summary>Menu_9 of the window opens Preferences; the settings are chosen and it is closed.</summary>
+    Private Sub SetPreferences(ByVal window As Control, ByVal menuKey As String, ByVal gray As Boolean, ByVal sound As String, ByVal decp As Integer)
+        Press(window, menuKey, "Menu_9")
+        Dim pref As Form = Global_("obj_Pref")
+        CType(Ctl(pref, If(gray, "rdoGray", "rdoGreen")), RadioButton).Checked = True
+        CType(Ctl(pref, sound), RadioButton).Checked = True
+        CType(Ctl(pref, "rdoEuropean"), RadioButton).Checked = True
+        CType(Ctl(pref, "nudDecP"), NumericUpDown).Value = decp
+        pref.Close()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' With 2 decimal places in the fixed mode 2/3 shows 0.67; with sound None a key reads no
+    ''' sound file; sound, date format and decimal places come back after a restart.
+    ''' </summary>
+    <Fact>
+    Public Sub DecimalPlacesAndSound_TakeEffect_AndSurviveRestart()
+        ' Reading a file sets its access time again once that is not after its write time.
+        Dim loud As String = Path.Combine(Dir, "Loud")
+        Dim past As New Date(2000, 1, 1)
+        Run(Sub()
+                File.SetLastAccessTime(loud, past)
+                SetPreferences(Main, "MENU", False, "rdoNone", 2)
+                Assert.NotEqual(past, File.GetLastAccessTime(loud))
+                Assert.True(Main.Visible)
+                Click(Ctl(Main, "Pic_Dec"))
+                File.SetLastAccessTime(loud, past)
+                Press(Main, "CLEAR", "2", "/", "3", "=")
+                Assert.Equal("=  " & 0.67.ToString("F2"), CType(Ctl(Main, "lbl_Answer"), Label).Text)
+                Assert.Equal(past, File.GetLastAccessTime(loud))
+            End Sub)
+        Run(Sub()
+                Assert.Equal(2, Global_("Pref_Sound"))
+                Assert.Equal(1, Global_("Pref_DateTime"))
+                Assert.Equal(2, Global_("DecP"))
+            End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The gray skin: the main window cuts its keys again from the "1" files (here a red
+    ''' MxCalc_Potrait1.gif) and turns gray.
+    ''' </summary>
+    <Fact>
+    Public Sub GraySkin_ReloadsMainKeysFromSkin1Files()
+        Dim sheet As String = Path.Combine(Dir, "MxCalc_Potrait1.gif")
+        Dim original As Byte() = File.ReadAllBytes(sheet)
+        Try
+            Using red As New Bitmap(240, 294)
+                Graphics.FromImage(red).Clear(Color.Red)
+                red.Save(sheet, Imaging.ImageFormat.Gif)
+            End Using
+            Run(Sub()
+                    SetPreferences(Main, "MENU", True, "rdoLoud", 4)
+                    Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), Main.BackColor.ToArgb())
+                    Dim seven As PictureButton = Main.Controls.OfType(Of PictureButton)().Single(Function(k) k.Visible And k.Text = "7")
+                    Assert.Equal(Color.Red.ToArgb(), CType(seven.BackgroundImage, Bitmap).GetPixel(1, 1).ToArgb())
+                End Sub)
+        Finally
+            File.WriteAllBytes(sheet, original)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Opened from the solver, the gray skin gives the solver new keys, each in the place and
+    ''' visibility of the one it replaces, and its gray colour; the solver is shown again.
+    ''' </summary>
+    <Fact>
+    Public Sub GraySkin_FromSolver_RebuildsItsKeys()
+        Run(Sub()
+                Press(Main, "MENU", "Menu_8")
+                Dim solver As Form = Global_("obj_Solver")
+                Dim oldKeys = solver.Controls.OfType(Of PictureButton)().ToArray()
+                Dim before = oldKeys.Select(Function(k) k.Text & k.Bounds.ToString() & k.Visible).ToArray()
+                SetPreferences(solver, "btn_Menu", True, "rdoLoud", 4)
+                Dim keys = solver.Controls.OfType(Of PictureButton)().ToArray()
+                Assert.True(solver.Visible)
+                Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), solver.BackColor.ToArgb())
+                Assert.Empty(keys.Intersect(oldKeys))
+                Assert.Equal(before, keys.Select(Function(k) k.Text & k.Bounds.ToString() & k.Visible).ToArray())
+            End Sub)
+    End Sub
+End Class
