@@ -95,7 +95,8 @@ Partial Public Class MxCalcSE
                         _ResizeMatrix()
 
                     Case 1 'copy matrix
-                        Gtp.Offset(CInt(Row_UpDown.Value), CInt(Column_UpDown.Value))
+                        ' The copy's size is its source's; the up-downs are hidden in this dialog.
+                        Gtp = CmbMatrix.Item(C1FlexGrid3(0, C1FlexGrid3.ColSel))
 
                         CmbMatrix.Item(cmb_Matrix.Text) = Gtp
                         _CopyMatrix()

@@ -283,8 +283,6 @@ ee:
             lst_Matrix.Visible = True
             lst_Matrix.BringToFront()
             lst_Matrix.DataSource = CmbMatrix.CmbPopulate_Created_Matrix
-            ' Binding selects the first name; cleared so that tapping it is a change too.
-            lst_Matrix.SelectedIndex = -1
             bool_MatrixLoaded = True
             ' Each row is 19 pixels plus 2, so 5 names give 97. From 8 names on the height stays
             ' at 135 and the list scrolls.

@@ -8,6 +8,13 @@ Public Class PictureButton
     Private m_Pressed As Boolean
     Public PressedImage As Image
 
+    ''' <summary>
+    ''' A tap leaves the focus where it was: _DeleteMatrix reads C1FlexGrid3.Focused.
+    ''' </summary>
+    Public Sub New()
+        SetStyle(ControlStyles.Selectable, False)
+    End Sub
+
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
         m_Pressed = True
         Refresh()

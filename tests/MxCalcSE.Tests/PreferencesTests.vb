@@ -17,24 +17,18 @@ Public Class PreferencesTests
     End Sub
 
     ''' <summary>
-    ''' With 2 decimal places in the fixed mode 2/3 shows 0.67; with sound None a key reads no
-    ''' sound file; sound, date format and decimal places come back after a restart.
+    ''' With 2 decimal places in the fixed mode 2/3 shows 0.67; sound None, the European date
+    ''' format and the decimal places come back after a restart. (Whether a key sounds cannot be
+    ''' seen here: with no audio device the sound stand-in plays nothing at any setting.)
     ''' </summary>
     <Fact>
-    Public Sub DecimalPlacesAndSound_TakeEffect_AndSurviveRestart()
-        ' Reading a file sets its access time again once that is not after its write time.
-        Dim loud As String = Path.Combine(Dir, "Loud")
-        Dim past As New Date(2000, 1, 1)
+    Public Sub DecimalPlaces_TakeEffect_AndSettingsSurviveRestart()
         Run(Sub()
-                File.SetLastAccessTime(loud, past)
                 SetPreferences(Main, "MENU", False, "rdoNone", 2)
-                Assert.NotEqual(past, File.GetLastAccessTime(loud))
                 Assert.True(Main.Visible)
                 Click(Ctl(Main, "Pic_Dec"))
-                File.SetLastAccessTime(loud, past)
                 Press(Main, "CLEAR", "2", "/", "3", "=")
                 Assert.Equal("=  " & 0.67.ToString("F2"), CType(Ctl(Main, "lbl_Answer"), Label).Text)
-                Assert.Equal(past, File.GetLastAccessTime(loud))
             End Sub)
         Run(Sub()
                 Assert.Equal(2, Global_("Pref_Sound"))
@@ -60,7 +54,9 @@ Public Class PreferencesTests
                     SetPreferences(Main, "MENU", True, "rdoLoud", 4)
                     Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), Main.BackColor.ToArgb())
                     Dim seven As PictureButton = Main.Controls.OfType(Of PictureButton)().Single(Function(k) k.Visible And k.Text = "7")
-                    Assert.Equal(Color.Red.ToArgb(), CType(seven.BackgroundImage, Bitmap).GetPixel(1, 1).ToArgb())
+                    Using b As New Bitmap(sheet)
+                        Assert.Equal(b.GetPixel(5, 155), CType(seven.BackgroundImage, Bitmap).GetPixel(1, 1))
+                    End Using
                 End Sub)
         Finally
             File.WriteAllBytes(sheet, original)

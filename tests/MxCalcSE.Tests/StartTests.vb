@@ -16,11 +16,11 @@ Public Class StartTests
         Dim keys As PictureButton() = {}
         Dim deadline As Date = Now.AddSeconds(60)
         Using dialogs As New DialogHelper(), watch As New Timer With {.Interval = 250}
-            ' Once the notice is answered and Load is through, the keys are read and the window
+            ' Once the notice is answered and Load is through (bool_Intialize), the keys are read and the window
             ' closed, which ends Application.Run in Intialize_Reg.
             AddHandler watch.Tick, Sub()
                                        main = Application.OpenForms.OfType(Of Global.MxCalcSE.MxCalcSE)().FirstOrDefault()
-                                       If main IsNot Nothing AndAlso dialogs.Seen.Contains(Notice) Then
+                                       If main IsNot Nothing AndAlso dialogs.Seen.Contains(Notice) AndAlso CBool(main.GetType().GetField("bool_Intialize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main)) Then
                                            keys = main.Controls.OfType(Of PictureButton)().Where(Function(k) k.Visible).ToArray()
                                            watch.Stop()
                                            main.Close()

@@ -76,7 +76,12 @@ namespace C1.Win.C1FlexGrid
 			// unbinding keeps the layout; binding builds columns and rows from the list
 			_props = null;
 			if (_list != null)
+			{
 				Refresh(true, new ListChangedEventArgs(ListChangedType.Reset, -1));
+				// a new binding puts the cursor on the first data cell, raising the selection events
+				if (_grid._rows.Count > _grid._rows.Fixed && _grid._cols.Count > _grid._cols.Fixed)
+					_grid._selHandler.Select(view, new CellRange(_grid, _grid._rows.Fixed, _grid._cols.Fixed), false);
+			}
 			else
 				_grid.NotifyViews(GridChangedTypeEnum.GridChanged);
 		}
