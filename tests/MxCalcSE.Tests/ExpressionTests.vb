@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Reflection
 Imports Calc = MxCalcSE.MxCalcSE
 
@@ -7,75 +6,17 @@ Imports Calc = MxCalcSE.MxCalcSE
 ''' evaluator's error messages as lbl_Answer shows them.
 ''' </summary>
 Public Class ExpressionTests
-    Implements IDisposable
-
-    Private ReadOnly dir As String = Path.GetDirectoryName(GetType(Calc).Assembly.Location)
-    Private ReadOnly saved As String = File.ReadAllText(Path.Combine(dir, "MxCalcData.xml"))
-    Private ReadOnly dialogs As New DialogHelper()
-    Private ReadOnly f As Calc
-    Private Shared ReadOnly Module2 As Type = GetType(Calc).Assembly.GetType("MxCalcSE.Module2")
-    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-
-    Public Sub New()
-        ' The device shell gives the form the portrait work area before Load.
-        f = New Calc With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Size = New Size(240, 294)}
-        f.Show()
-        Application.DoEvents()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        f.Dispose()
-        dialogs.Dispose()
-        ' Changing modes saves each mode's entry into the data file.
-        File.WriteAllText(Path.Combine(dir, "MxCalcData.xml"), saved)
-    End Sub
-
-    Private Shared Property G(ByVal name As String) As Object
-        Get
-            Return Module2.GetField(name).GetValue(Nothing)
-        End Get
-        Set(ByVal value As Object)
-            Module2.GetField(name).SetValue(Nothing, value)
-        End Set
-    End Property
-
-    ''' <summary>The form's control of that field name.</summary>
-    Private Function Ctl(ByVal name As String) As Control
-        Return GetType(Calc).GetProperty(name, Flags).GetValue(f)
-    End Function
-
-    ''' <summary>The visible key whose command id is text.</summary>
-    Private Function Find(ByVal parent As Control, ByVal text As String) As Control
-        For Each c As Control In parent.Controls
-            If c.Visible And TypeOf c Is PictureButton And c.Text = text Then Return c
-            Dim inner As Control = Find(c, text)
-            If inner IsNot Nothing Then Return inner
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Clicks the visible keys named in keys, in order ("Pic_..." names a picture).</summary>
-    Private Sub Press(ByVal keys As String)
-        For Each key As String In keys.Split(" "c)
-            Dim c As Control = If(key.StartsWith("Pic_"), Ctl(key), Find(f, key))
-            Assert.True(c IsNot Nothing, "no visible key " & key)
-            GetType(Control).GetMethod("OnClick", Flags).Invoke(c, New Object() {EventArgs.Empty})
-        Next
-    End Sub
+    Inherits MainFormDriver
 
     ''' <summary>Opens a mode from the menu (Menu_n); Menu_11 turns to the menu's second page.</summary>
     Private Sub Mode(ByVal menu As String)
         Press("MENU")
-        If Find(f, menu) Is Nothing Then Press("Menu_11")
+        If FindKey(f, menu) Is Nothing Then Press("Menu_11")
         Press(menu)
     End Sub
 
     Private Function Shown(ByVal value As Double) As String
         Return "=  " & f.Show_Label(CStr(value))
-    End Function
-
-    Private Function Answer() As String
-        Return Ctl("lbl_Answer").Text
     End Function
 
     <Theory>
@@ -92,7 +33,7 @@ Public Class ExpressionTests
     <Fact>
     Public Sub TrigInEachAngleMode()
         Mode("Menu_1")
-        Do Until G("Angle_Type") = 0
+        Do Until Global_("Angle_Type") = 0
             Press("Pic_Angle")
         Loop
         Press("sin( 3 0 MID19 =")
@@ -106,7 +47,7 @@ Public Class ExpressionTests
     <Fact>
     Public Sub HyperbolicTakesTheAngleMode()
         Mode("Menu_2")
-        Do Until G("Angle_Type") = 0
+        Do Until Global_("Angle_Type") = 0
             Press("Pic_Angle")
         Loop
         Press("sinh( 1 8 0 MID19 =")
@@ -125,9 +66,9 @@ Public Class ExpressionTests
         Mode("Menu_4")
         Press("PV(")
         Assert.True(Ctl("Pic_TipTxt").Visible)
-        Assert.Equal("pv(rate,nper,pmt,fv,beg/end)", GetType(Calc).GetField("str_Tip", Flags).GetValue(f))
+        Assert.Equal("pv(rate,nper,pmt,fv,beg/end)", GetType(Calc).GetField("str_Tip", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
         Press("5 COMMA")
-        Assert.Equal("nper", GetType(Calc).GetField("str_High", Flags).GetValue(f))
+        Assert.Equal("nper", GetType(Calc).GetField("str_High", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
         Press("1 MID19")
         Assert.False(Ctl("Pic_TipTxt").Visible)
     End Sub
@@ -135,7 +76,7 @@ Public Class ExpressionTests
     <Fact>
     Public Sub StatisticsOverTheData()
         Mode("Menu_3")
-        G("stack_stats") = New Double() {2, 4, 4, 4, 5, 5, 7, 9}
+        Global_("stack_stats") = New Double() {2, 4, 4, 4, 5, 5, 7, 9}
         Press("SD_SSD =")
         Assert.Equal(Shown(2), Answer())
     End Sub
@@ -154,10 +95,10 @@ Public Class ExpressionTests
     <InlineData(0, 1, "SHIFT 3 B_lsh 4 =", "48")>
     Public Sub BaseConversionOperators(ByVal base As Integer, ByVal bit As Integer, ByVal keys As String, ByVal expected As String)
         Mode("Menu_16")
-        Do Until G("tbase") = base
+        Do Until Global_("tbase") = base
             Press("BASE")
         Loop
-        Do Until G("tbit") = bit
+        Do Until Global_("tbit") = bit
             Press("BIT")
         Loop
         Press(keys)
@@ -171,10 +112,10 @@ Public Class ExpressionTests
         Dim b As New Global.MxCalcSE._Matrix With {.Matrix_Name = "B", .Matrix_size = New Point(1, 1)}
         b.Create_NewMatrix = New Double(,) {{1, 2}, {0, 1}}
         Mode("Menu_15")
-        G("Matrix1") = New Global.MxCalcSE._Matrix() {a, b}
+        Global_("Matrix1") = New Global.MxCalcSE._Matrix() {a, b}
         Ctl("txtVal").Text = "[A]*2[B]"
         Press("=")
-        Assert.Equal(New Double(,) {{4, 10}, {8, 22}}, CType(G("Result_Matrix"), Double(,)))
+        Assert.Equal(New Double(,) {{4, 10}, {8, 22}}, CType(Global_("Result_Matrix"), Double(,)))
         Assert.Equal("Size = 2 x 2", Ctl("lbl_ResultSize").Text)
     End Sub
 

@@ -12,7 +12,9 @@ Imports Calc = MxCalcSE.MxCalcSE
 Public MustInherit Class MainFormDriver
     Implements IDisposable
 
-    Private ReadOnly data As String = Path.Combine(Path.GetDirectoryName(GetType(Calc).Assembly.Location), "MxCalcData.xml")
+    Protected Shared ReadOnly Dir As String = Path.GetDirectoryName(GetType(Calc).Assembly.Location)
+    Private Shared ReadOnly Module2 As Type = GetType(Calc).Assembly.GetType("MxCalcSE.Module2")
+    Private ReadOnly data As String = Path.Combine(Dir, "MxCalcData.xml")
     Private ReadOnly saved As String = File.ReadAllText(data)
     Protected ReadOnly dialogs As New DialogHelper()
     Protected f As Calc
@@ -23,39 +25,66 @@ Public MustInherit Class MainFormDriver
     End Sub
 
     ''' <summary>
-    ''' Starts the program's window as the device shell gives it (the work area, no border), with the
+    ''' Starts the program's window as FuncClass does (obj_main1, fitted to the work area), with the
     ''' data of the modes as a new process has it.
     ''' </summary>
     Protected Sub Start()
-        Dim module2 As Type = GetType(Calc).Assembly.GetType("MxCalcSE.Module2")
         For Each name As String In {"Matrix1", "Result_Matrix", "stack_stats", "Val_N", "Last_N"}
-            module2.GetField(name).SetValue(Nothing, Nothing)
+            Global_(name) = Nothing
         Next
-        f = New Calc With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, .Size = New Size(240, 294)}
+        f = New Calc()
+        Global_("obj_main1") = f
+        Module2.GetMethod("Fit_WorkArea").Invoke(Nothing, {f})
         f.Show()
         Application.DoEvents()
+    End Sub
+
+    ''' <summary>Closes the window, which saves, and starts it again.</summary>
+    Protected Sub Restart()
+        f.Close()
+        f.Dispose()
+        Start()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         f.Dispose()
         dialogs.Dispose()
         File.WriteAllText(data, saved)
+        Global_("Curr_Skin") = 0
     End Sub
+
+    ''' <summary>A field of the program's module (Module2).</summary>
+    Protected Shared Property Global_(ByVal name As String) As Object
+        Get
+            Return Module2.GetField(name).GetValue(Nothing)
+        End Get
+        Set(ByVal value As Object)
+            Module2.GetField(name).SetValue(Nothing, value)
+        End Set
+    End Property
 
     ''' <summary>A control of the form by its field name (the designer names none).</summary>
     Protected Function Ctl(ByVal name As String) As Control
-        Return GetType(Calc).GetProperty(name, Flags).GetValue(f)
+        Return Ctl(f, name)
+    End Function
+
+    Protected Shared Function Ctl(ByVal owner As Control, ByVal name As String) As Control
+        Return owner.GetType().GetProperty(name, Flags).GetValue(owner)
     End Function
 
     Protected Function Grid(ByVal name As String) As C1FlexGrid
         Return Ctl(name)
     End Function
 
-    ''' <summary>Taps, in order, the visible keys with these command ids or the controls with these field names.</summary>
     Protected Sub Press(ByVal keys As String)
+        Press(f, keys)
+    End Sub
+
+    ''' <summary>Taps, in order, the visible keys with these command ids or the controls with these field names, on owner.</summary>
+    Protected Sub Press(ByVal owner As Control, ByVal keys As String)
         For Each key As String In keys.Split(" "c)
-            Dim c As Control = FindKey(f, key)
-            If c Is Nothing AndAlso GetType(Calc).GetProperty(key, Flags) IsNot Nothing Then c = Ctl(key)
+            Dim c As Control = FindKey(owner, key)
+            If c Is Nothing AndAlso owner.GetType().GetProperty(key, Flags) IsNot Nothing Then c = Ctl(owner, key)
             Assert.True(c IsNot Nothing AndAlso c.Visible, "no visible key " & key)
             Click(c, New Point(2, 2))
         Next
@@ -83,7 +112,7 @@ Public MustInherit Class MainFormDriver
     End Sub
 
     ' The visible key with this command id, the innermost first (the pads lie over the keypad).
-    Private Function FindKey(ByVal parent As Control, ByVal key As String) As Control
+    Protected Function FindKey(ByVal parent As Control, ByVal key As String) As Control
         For Each c As Control In parent.Controls
             If Not c.Visible Then Continue For
             Dim inner As Control = FindKey(c, key)

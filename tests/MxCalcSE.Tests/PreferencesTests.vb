@@ -2,11 +2,11 @@ Imports System.IO
 Imports System.Linq
 
 Public Class PreferencesTests
-    Inherits MainWindowTest
+    Inherits MainFormDriver
 
     ''' <summary>Menu_9 of the window opens Preferences; the settings are chosen and it is closed.</summary>
     Private Sub SetPreferences(ByVal window As Control, ByVal menuKey As String, ByVal gray As Boolean, ByVal sound As String, ByVal decp As Integer)
-        Press(window, menuKey, "Menu_9")
+        Press(window, menuKey & " Menu_9")
         Dim pref As Form = Global_("obj_Pref")
         CType(Ctl(pref, If(gray, "rdoGray", "rdoGreen")), RadioButton).Checked = True
         CType(Ctl(pref, sound), RadioButton).Checked = True
@@ -23,18 +23,15 @@ Public Class PreferencesTests
     ''' </summary>
     <Fact>
     Public Sub DecimalPlaces_TakeEffect_AndSettingsSurviveRestart()
-        Run(Sub()
-                SetPreferences(Main, "MENU", False, "rdoNone", 2)
-                Assert.True(Main.Visible)
-                Click(Ctl(Main, "Pic_Dec"))
-                Press(Main, "CLEAR", "2", "/", "3", "=")
-                Assert.Equal("=  " & 0.67.ToString("F2"), CType(Ctl(Main, "lbl_Answer"), Label).Text)
-            End Sub)
-        Run(Sub()
-                Assert.Equal(2, Global_("Pref_Sound"))
-                Assert.Equal(1, Global_("Pref_DateTime"))
-                Assert.Equal(2, Global_("DecP"))
-            End Sub)
+        SetPreferences(f, "MENU", False, "rdoNone", 2)
+        Assert.True(f.Visible)
+        Press("Pic_Dec CLEAR 2 / 3 =")
+        Assert.Equal("=  " & 0.67.ToString("F2"), CType(Ctl("lbl_Answer"), Label).Text)
+
+        Restart()
+        Assert.Equal(2, Global_("Pref_Sound"))
+        Assert.Equal(1, Global_("Pref_DateTime"))
+        Assert.Equal(2, Global_("DecP"))
     End Sub
 
     ''' <summary>
@@ -50,14 +47,12 @@ Public Class PreferencesTests
                 Graphics.FromImage(red).Clear(Color.Red)
                 red.Save(sheet, Imaging.ImageFormat.Gif)
             End Using
-            Run(Sub()
-                    SetPreferences(Main, "MENU", True, "rdoLoud", 4)
-                    Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), Main.BackColor.ToArgb())
-                    Dim seven As PictureButton = Main.Controls.OfType(Of PictureButton)().Single(Function(k) k.Visible And k.Text = "7")
-                    Using b As New Bitmap(sheet)
-                        Assert.Equal(b.GetPixel(5, 155), CType(seven.BackgroundImage, Bitmap).GetPixel(1, 1))
-                    End Using
-                End Sub)
+            SetPreferences(f, "MENU", True, "rdoLoud", 4)
+            Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), f.BackColor.ToArgb())
+            Dim seven As PictureButton = f.Controls.OfType(Of PictureButton)().Single(Function(k) k.Visible And k.Text = "7")
+            Using b As New Bitmap(sheet)
+                Assert.Equal(b.GetPixel(5, 155), CType(seven.BackgroundImage, Bitmap).GetPixel(1, 1))
+            End Using
         Finally
             File.WriteAllBytes(sheet, original)
         End Try
@@ -69,17 +64,15 @@ Public Class PreferencesTests
     ''' </summary>
     <Fact>
     Public Sub GraySkin_FromSolver_RebuildsItsKeys()
-        Run(Sub()
-                Press(Main, "MENU", "Menu_8")
-                Dim solver As Form = Global_("obj_Solver")
-                Dim oldKeys = solver.Controls.OfType(Of PictureButton)().ToArray()
-                Dim before = oldKeys.Select(Function(k) k.Text & k.Bounds.ToString() & k.Visible).ToArray()
-                SetPreferences(solver, "btn_Menu", True, "rdoLoud", 4)
-                Dim keys = solver.Controls.OfType(Of PictureButton)().ToArray()
-                Assert.True(solver.Visible)
-                Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), solver.BackColor.ToArgb())
-                Assert.Empty(keys.Intersect(oldKeys))
-                Assert.Equal(before, keys.Select(Function(k) k.Text & k.Bounds.ToString() & k.Visible).ToArray())
-            End Sub)
+        Press("MENU Menu_8")
+        Dim solver As Form = Global_("obj_Solver")
+        Dim oldKeys = solver.Controls.OfType(Of PictureButton)().ToArray()
+        Dim before = oldKeys.Select(Function(k) k.Text & k.Bounds.ToString() & k.Visible).ToArray()
+        SetPreferences(solver, "btn_Menu", True, "rdoLoud", 4)
+        Dim keys = solver.Controls.OfType(Of PictureButton)().ToArray()
+        Assert.True(solver.Visible)
+        Assert.Equal(Color.FromArgb(128, 128, 128).ToArgb(), solver.BackColor.ToArgb())
+        Assert.Empty(keys.Intersect(oldKeys))
+        Assert.Equal(before, keys.Select(Function(k) k.Text & k.Bounds.ToString() & k.Visible).ToArray())
     End Sub
 End Class
