@@ -416,8 +416,11 @@ Public Class Equation_Solver
         End If
 
         C2 = B * C
-        ' C1 is overwritten with C1*A here, so the check above has to run first, while it still
-        ' holds the second row's own y coefficient.
+        ' Both equations are scaled so y cancels: the first by C1, the second by B. For x+y=3,
+        ' x-y=1: X=(3*(-1)-1*1)/(1*(-1)-1)=2.
+        X = (E1 * C1 - E2 * B) / (A * C1 - C2)
+        ' C1 is overwritten with C1*A here, so the check above and X have to come first, while it
+        ' still holds the second row's own y coefficient.
         C1 = C1 * A
 
         CE = E1 * C
@@ -426,9 +429,6 @@ Public Class Equation_Solver
         ' Both equations are scaled so x cancels: the first by C, the second by A. Example x+y=3,
         ' x-y=1: C2=1, C1=-1, CE=3, CE2=1, so Y=(3-1)/(1-(-1))=1.
         Y = (CE - CE2) / (C2 - C1)
-        ' X is back-substituted into the first equation, so it divides by that row's x
-        ' coefficient. In the example above X=(3-1*1)/1=2.
-        X = (E1 - Y * B) / A
 
         txt_RX.Text = X
         txt_RY.Text = Y

@@ -157,12 +157,14 @@ Module Functionmod
 	End Function
 
 	Public Function Median() As Double
-		' The middle positions are taken as stored, so this is the median only if Stat_Data is
-		' already in order. With 4 values, indexes 1 and 2 are averaged.
+		' The middle positions of an ordered copy; Stat_Data keeps the order it was keyed in.
+		' With 4 values, indexes 1 and 2 are averaged.
+		Dim Sorted() As Double = Stat_Data.Clone()
+		Array.Sort(Sorted)
 		If N_VAlUE() Mod 2 = 0 Then
-			Return (Stat_Data(Int(N_VAlUE() / 2)) + Stat_Data(Int(N_VAlUE() / 2) - 1)) / 2
+			Return (Sorted(Int(N_VAlUE() / 2)) + Sorted(Int(N_VAlUE() / 2) - 1)) / 2
 		Else
-			Return Stat_Data(Int(N_VAlUE() / 2))
+			Return Sorted(Int(N_VAlUE() / 2))
 		End If
 	End Function
 

@@ -377,7 +377,7 @@ ee:
         e.Graphics.FillRectangle(br, 0, 0, Me.pnl_MatrixResult.Width - 1, Me.pnl_MatrixResult.Height - 1)
     End Sub
 
-    Private Sub Pnl_Ans_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Pnl_Ans.Click
+    Private Sub Pnl_Ans_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Pnl_Ans.Click, lbl_Answer.Click
         Pnl_Ans.Visible = False
     End Sub
     Function DecryptText(ByRef strText As String, ByVal strPwd As String) As String

@@ -258,14 +258,13 @@ Partial Public Class Webmoney
             Label2.Text = btncurr1.Text
             Label3.Text = btncurr2.Text
             pnl_web.Visible = False
-            ' The rate boxes first get each currency's stored factor rounded to 3 places.
-            ' Factor(1) and Factor(2) are read back from those rounded texts, so until a currency
-            ' is reselected or rates are updated they carry at most three decimals.
+            ' The rate boxes show each currency's stored factor rounded to 3 places; the factors
+            ' themselves are the stored rates.
             txtcurr1.Text = Math.Round(Get_Factor(Label2.Text), 3)
             txtcurr2.Text = Math.Round(Get_Factor(Label3.Text), 3)
             Factor(0) = Get_Factor(btnbase.Text)
-            Factor(1) = CDbl(txtcurr1.Text)
-            Factor(2) = CDbl(txtcurr2.Text)
+            Factor(1) = Get_Factor(Label2.Text)
+            Factor(2) = Get_Factor(Label3.Text)
             from_Fact = frm_Factor.combo1
             ' Fixed slot order: 0 base, 1 first currency, 2 second currency.
             ' lstcurrency_SelectedIndexChanged and ComboBox4_SelectedIndexChanged rely on it.

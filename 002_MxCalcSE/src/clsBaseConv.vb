@@ -148,7 +148,7 @@ Public Class clsBaseConv
     ''' Omvandlar hex till decimal
     ''' </summary>
     Private Sub Hex_toDec()
-        ' Convert.ToInt32 throws for strings longer than eight hex digits. The Catch then sums
+        ' Convert.ToUInt32 throws for strings longer than eight hex digits. The Catch then sums
         ' each digit times 16^position as a Double. Large sums are stored in scientific notation,
         ' which Check_BitSize detects by its "E".
         Dim retVal As Double
@@ -156,7 +156,7 @@ Public Class clsBaseConv
         For Me.i = 0 To arr1.GetUpperBound(0)
             If arr1(Me.i) = "1" Then
                 Try
-                    arr_main(Me.i) = Convert.ToInt32(arr_main(Me.i), 16)
+                    arr_main(Me.i) = Convert.ToUInt32(arr_main(Me.i), 16)
                 Catch ex As Exception
                     power = arr_main(Me.i).Length - 1
                     For Me.j = 0 To arr_main(Me.i).Length - 1
@@ -184,7 +184,7 @@ Public Class clsBaseConv
         For I = 0 To arr1.GetUpperBound(0)
             If arr1(I) = "1" Then
                 Try
-                    arr_main(I) = Convert.ToInt32(arr_main(I), 8)
+                    arr_main(I) = Convert.ToUInt32(arr_main(I), 8)
                 Catch ex As Exception
                     power = arr_main(I).Length - 1
                     For k = 0 To arr_main(I).Length - 1
@@ -202,13 +202,13 @@ Public Class clsBaseConv
     ''' Omvandlar bin till decimal
     ''' </summary>
     Private Sub Bin_toDec()
-        ' Convert.ToInt32 in base 2 takes up to 32 digits. Longer strings fall to the Catch, which
+        ' Convert.ToUInt32 in base 2 takes up to 32 digits. Longer strings fall to the Catch, which
         ' sums the bits as a Double, e.g. "1011" = 8+0+2+1 = 11.
         Dim chardecimal, power As Double
         For Me.i = 0 To arr1.GetUpperBound(0)
             If arr1(Me.i) = "1" Then
                 Try
-                    arr_main(Me.i) = Convert.ToInt32(arr_main(Me.i), 2)
+                    arr_main(Me.i) = Convert.ToUInt32(arr_main(Me.i), 2)
                 Catch ex As Exception
                     power = arr_main(Me.i).Length - 1
                     For Me.j = 0 To arr_main(Me.i).Length - 1

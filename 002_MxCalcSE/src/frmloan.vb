@@ -196,8 +196,8 @@ Public Class frmloan
                 IntpaidAccumu = 0
                 i = 1
                 ' Rows are added while the month count is at most the term; i moves only when a
-                ' row is added. The loop also stops early once a month's rounded balance is zero
-                ' or less.
+                ' row is added. The loop also stops early after the month whose rounded balance is
+                ' zero or less, so the month that pays the loan off is listed and counted.
                 While i <= intmon
                     'Fill the table
                     varcol = 0
@@ -214,7 +214,7 @@ Public Class frmloan
                     iRow = myDataTable.NewRow()
 
                     ' When the loop stops here, the row made above is never added to the table.
-                    If System.Math.Round(balprinci, 2) <= 0 Then
+                    If varrow > 1 And System.Math.Round(Bal, 2) <= 0 Then
                         Exit While
                     Else
                         iRow.Item(0) = varrow

@@ -75,6 +75,14 @@ Public Class CurrencyTests
         Next
     End Sub
 
+    ''' <summary>On opening (USD, EUR, GBP from the data file) 100 USD converts with the stored rates.</summary>
+    <Fact>
+    Public Sub Opening_ConvertsWithTheStoredRates()
+        Ctl("TextBox1").Focus()
+        Ctl("TextBox1").Text = "100"
+        Assert.Equal(Math.Round(100 * Rate("EUR") / Rate("USD"), 3), CDbl(Ctl("TextBox2").Text))
+    End Sub
+
     ''' <summary>
     ''' With the stand-in: "Currency updated", its rates stored, the update time kept, conversions
     ''' with the new rates. Once it is gone: the missing-Internet message, and the rates stay.

@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Reflection
 Imports Calc = MxCalcSE.MxCalcSE
 
@@ -117,6 +118,65 @@ Public Class ExpressionTests
         Press("=")
         Assert.Equal(New Double(,) {{4, 10}, {8, 22}}, CType(Global_("Result_Matrix"), Double(,)))
         Assert.Equal("Size = 2 x 2", Ctl("lbl_ResultSize").Text)
+    End Sub
+
+    ''' <summary>LOAN: 10000 at 12 % for a year is paid off in month 12, which is listed and counted.</summary>
+    <Fact>
+    Public Sub Loan_ListsAndCountsThePayoffMonth()
+        Mode("Menu_4")
+        Press("LOAN")
+        Using loan As Form = Global_("objLoan")
+            Ctl(loan, "txtprincipal").Text = "10000"
+            Ctl(loan, "txtinterest").Text = "12"
+            Ctl(loan, "txtyears").Text = "1"
+            CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
+            Dim table As DataTable = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
+            Assert.Equal({12, 12}, {table.Rows.Count, table.Rows(11)(0)})
+            Assert.Equal("661.86", Ctl(loan, "txtint").Text)
+        End Using
+    End Sub
+
+    ''' <summary>The solver's two linear equations where the first has no x: 0x+2y=4, x+y=5.</summary>
+    <Fact>
+    Public Sub Solver_TwoLinearEquations_FirstWithoutX()
+        Mode("Menu_8")
+        Using solver As Form = Global_("obj_Solver")
+            Press(solver, "_lst")
+            Pick(Ctl(solver, "lst_Functions"), "Quadratic Simultaneous")
+            Press(solver, "txt_X1 0 txt_Y1 2 txt_E1 4 txt_X2 1 txt_Y2 1 txt_E2 5 btn_1")
+            Assert.Equal("3 2", Ctl(solver, "txt_RX").Text & " " & Ctl(solver, "txt_RY").Text)
+        End Using
+    End Sub
+
+    ''' <summary>At 32 bits a value with its top bit set keeps it through every base and "=".</summary>
+    <Fact>
+    Public Sub BaseConversionAt32Bits_KeepsTheTopBit()
+        Mode("Menu_16")
+        Do Until Global_("tbit") = 2
+            Press("BIT")
+        Loop
+        Do Until Global_("tbase") = 2
+            Press("BASE")
+        Loop
+        Ctl("txtVal").Text = "FFFFFFFF"
+        Dim shown As New List(Of String)
+        For i As Integer = 1 To 4
+            Press("BASE")
+            shown.Add(Ctl("txtVal").Text)
+        Next
+        Assert.Equal({"37777777777", "4294967295", New String("1"c, 32), "FFFFFFFF"}, shown)
+        Press("=")
+        Assert.Equal("=  FFFFFFFF", Answer())
+    End Sub
+
+    ''' <summary>A tap on the answer line puts it away, uncovering the status boxes under it.</summary>
+    <Fact>
+    Public Sub TapOnTheAnswer_HidesIt()
+        Mode("Menu_0")
+        Press("2 + 3 =")
+        Assert.True(Ctl("Pnl_Ans").Visible)
+        Press("lbl_Answer")
+        Assert.False(Ctl("Pnl_Ans").Visible)
     End Sub
 
     <Theory>

@@ -53,4 +53,15 @@ Public Class StatisticsTests
         Press("Stats_0 MEAN_MEDIAN =")
         Assert.Equal("=  3", Answer())
     End Sub
+
+    ''' <summary>The median is the middle of the ordered data; the DATA grid keeps the keyed order.</summary>
+    <Fact>
+    Public Sub Median_TakesTheMiddleOfTheOrderedData()
+        Press("MENU Menu_3 DATA")
+        KeyData("9", "2", "4")
+        Press("Stats_0 SHIFT MEAN_MEDIAN =")
+        Assert.Equal("=  4", Answer())
+        Press("DATA")
+        Assert.Equal("9 | 2 | 4", Cells(Grid("C1FlexGrid1"), 1, 2))
+    End Sub
 End Class
