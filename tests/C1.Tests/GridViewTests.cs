@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Windows.Forms;
 using C1.Win.C1FlexGrid;
 using Xunit;
 
@@ -77,6 +78,33 @@ namespace C1.Tests
 				}
 			}
 			Assert.Contains("About C1FlexGrid", DialogHelper.Dismissed);
+		}
+
+		// moving rows or columns in code repaints a shown grid, as a drag with the mouse does
+		[Fact]
+		public void MoveRepaints()
+		{
+			using (DialogHelper.AutoDismiss())
+			using (Form f = new Form())
+			{
+				C1FlexGrid g = new C1FlexGrid();
+				f.Controls.Add(g);
+				f.Show();
+				Application.DoEvents();
+				int invalidated = 0;
+				g.Invalidated += delegate { invalidated++; };
+				g.Cols.Move(1, 3);
+				Assert.True(invalidated > 0);
+				invalidated = 0;
+				g.Rows.Move(1, 3);
+				Assert.True(invalidated > 0);
+				invalidated = 0;
+				g.Cols.MoveRange(1, 2, 3);
+				Assert.True(invalidated > 0);
+				invalidated = 0;
+				g.Rows.MoveRange(1, 2, 3);
+				Assert.True(invalidated > 0);
+			}
 		}
 
 		// the licence check never accepts and says so once per process, however often it runs

@@ -83,6 +83,25 @@ namespace C1.Win.C1FlexGrid
 			NotifyViews(GridChangedTypeEnum.ColRemoved, -1, index);
 		}
 
+
+		/// <summary>
+		/// Moves a column to a new position and repaints the grid.
+		/// </summary>
+		public override void Move(int indexOld, int indexNew)
+		{
+			base.Move(indexOld, indexNew);
+			NotifyViews(GridChangedTypeEnum.ColMoved);
+		}
+
+		/// <summary>
+		/// Moves one or more columns to a new position and repaints the grid.
+		/// </summary>
+		public override void MoveRange(int index, int count, int indexNew)
+		{
+			base.MoveRange(index, count, indexNew);
+			NotifyViews(GridChangedTypeEnum.ColMoved);
+		}
+
 		//------------------------------------------------------------------------------
 		void RemoveItem(int index)
 		{

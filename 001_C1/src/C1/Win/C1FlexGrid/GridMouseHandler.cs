@@ -304,13 +304,11 @@ namespace C1.Win.C1FlexGrid
 					if (_isCol)
 					{
 						cols.Move(_index, target);
-						_view._grid.NotifyViews(GridChangedTypeEnum.ColMoved);
 						_view.OnAfterDragRowCol(new DragRowColEventArgs(-1, target));
 					}
 					else
 					{
 						rows.Move(_index, target);
-						_view._grid.NotifyViews(GridChangedTypeEnum.RowMoved);
 						_view.OnAfterDragRowCol(new DragRowColEventArgs(target, -1));
 					}
 					break;

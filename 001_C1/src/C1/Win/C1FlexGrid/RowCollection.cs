@@ -71,6 +71,25 @@ namespace C1.Win.C1FlexGrid
 			RemoveInternal(index, true);
 		}
 
+
+		/// <summary>
+		/// Moves a row to a new position and repaints the grid.
+		/// </summary>
+		public override void Move(int indexOld, int indexNew)
+		{
+			base.Move(indexOld, indexNew);
+			NotifyViews(GridChangedTypeEnum.RowMoved);
+		}
+
+		/// <summary>
+		/// Moves one or more rows to a new position and repaints the grid.
+		/// </summary>
+		public override void MoveRange(int index, int count, int indexNew)
+		{
+			base.MoveRange(index, count, indexNew);
+			NotifyViews(GridChangedTypeEnum.RowMoved);
+		}
+
 		//------------------------------------------------------------------------------
 		// node = true makes the new row a node (subtotal row)
 		internal Row InsertInternal(int index, bool notify, bool node)
