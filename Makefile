@@ -4,6 +4,7 @@ RUNNER  = $(HOME)/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.c
 APP     = 002_MxCalcSE/src/bin/Debug/net48
 SCREEN  = 240x320x24
 export MONO_IOMAP = all
+export FONTCONFIG_FILE = $(CURDIR)/stubs/fonts/fonts.conf
 
 .PHONY: build test run run-headless example
 build:

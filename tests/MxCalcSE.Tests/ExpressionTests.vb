@@ -179,6 +179,24 @@ Public Class ExpressionTests
         Assert.False(Ctl("Pnl_Ans").Visible)
     End Sub
 
+    ''' <summary>The answer line draws its text in the device's font, not only holds it.</summary>
+    <Fact>
+    Public Sub AnswerLine_DrawsTheAnswer()
+        Mode("Menu_0")
+        Press("2 + 3 * 4 ^ 2 =")
+        Dim lbl As Control = Ctl("lbl_Answer")
+        Dim inked As Integer = 0
+        Using bmp As New Bitmap(lbl.Width, lbl.Height)
+            lbl.DrawToBitmap(bmp, New Rectangle(0, 0, lbl.Width, lbl.Height))
+            For x As Integer = 0 To bmp.Width - 1
+                For y As Integer = 0 To bmp.Height - 1
+                    If bmp.GetPixel(x, y).ToArgb() <> lbl.BackColor.ToArgb() Then inked += 1
+                Next
+            Next
+        End Using
+        Assert.True(inked > 20, inked & " pixels drawn")
+    End Sub
+
     <Theory>
     <InlineData("", "No Input")>
     <InlineData("2E3", "Syntax Error")>
