@@ -83,7 +83,6 @@ namespace C1.Win.C1FlexGrid
 			NotifyViews(GridChangedTypeEnum.ColRemoved, -1, index);
 		}
 
-
 		/// <summary>
 		/// Moves a column to a new position and repaints the grid.
 		/// </summary>

@@ -71,7 +71,6 @@ namespace C1.Win.C1FlexGrid
 			RemoveInternal(index, true);
 		}
 
-
 		/// <summary>
 		/// Moves a row to a new position and repaints the grid.
 		/// </summary>
