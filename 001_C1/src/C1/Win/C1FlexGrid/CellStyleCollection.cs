@@ -163,15 +163,18 @@ namespace C1.Win.C1FlexGrid
 			Style style = (Style)_styles[index];
 
 			// reset references to this style
-			for (int r = 0; r < _grid._rows.Count; r++)	// rows
-				if (_grid._rows[r]._style == style) _grid._rows[r]._style = null;
-			for (int c = 0; c < _grid._cols.Count; c++)	// cols
-				if (_grid._cols[c]._style == style) _grid._cols[c]._style = null;
-			// Every cell is visited, so the cost grows with rows times columns.
-			for (int r = 0; r < _grid._rows.Count; r++)	// cells
-				for (int c = 0; c < _grid._cols.Count; c++)
-					if (_grid.GetCellStyle(r,c) == style) 
-						_grid.SetCellStyle(r, c, null);
+			if (_grid != null)
+			{
+				for (int r = 0; r < _grid._rows.Count; r++)	// rows
+					if (_grid._rows[r]._style == style) _grid._rows[r]._style = null;
+				for (int c = 0; c < _grid._cols.Count; c++)	// cols
+					if (_grid._cols[c]._style == style) _grid._cols[c]._style = null;
+				// Every cell is visited, so the cost grows with rows times columns.
+				for (int r = 0; r < _grid._rows.Count; r++)	// cells
+					for (int c = 0; c < _grid._cols.Count; c++)
+						if (_grid.GetCellStyle(r,c) == style) 
+							_grid.SetCellStyle(r, c, null);
+			}
 
 			// free style and remove from collection
 			_styleCtx.RemoveStyle((Style)_styles[index]);
