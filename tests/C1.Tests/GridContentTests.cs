@@ -122,6 +122,24 @@ namespace C1.Tests
 			Assert.True(g.Rows[4].Visible);
 			a.Collapsed = false;
 			Assert.True(g.Rows[3].Visible);
+
+			// below the data, an outer level's total goes below the inner level's total
+			C1FlexGrid b = new C1FlexGrid();
+			b.SubtotalPosition = SubtotalPositionEnum.BelowData;
+			b.Rows.Count = 4;
+			b.Cols.Count = 3;
+			for (int r = 1; r <= 3; r++)
+			{
+				b[r, 1] = groups[r - 1];
+				b[r, 2] = r;
+			}
+			b.Tree.Column = 1;
+			b.Subtotal(AggregateEnum.Sum, 2, 1, 2, "Inner {0}");
+			b.Subtotal(AggregateEnum.Sum, 1, 1, 2, "Outer {0}");
+			string order = "";
+			for (int r = 1; r < b.Rows.Count; r++)
+				order += b[r, 1] + " ";
+			Assert.Equal("A A Inner A Outer A B Inner B Outer B ", order);
 		}
 
 		// each text format saves and loads back the same cells, quotes and separators included

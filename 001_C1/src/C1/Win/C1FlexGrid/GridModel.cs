@@ -1134,7 +1134,7 @@ namespace C1.Win.C1FlexGrid
 				nrow = bot + 1;
 				// Mirror of the above-data case: skips deeper-level nodes that follow the group so
 				// the new row lands below them.
-				for (; nrow < _rows.Count-1 && _rows[nrow+1].IsNode && _rows[nrow+1]._nodeLevel >= level; nrow++);
+				for (; nrow < _rows.Count && _rows[nrow].IsNode && _rows[nrow]._nodeLevel > level; nrow++);
 			}
 			// An adjacent node at the same level is reused rather than duplicated, so running
 			// Subtotal twice at one level updates totals in place instead of stacking a second
