@@ -33,6 +33,10 @@ namespace C1.Tests
 			g.Clip = "7\tz";
 			Assert.Equal(7, g[3, 1]);
 			Assert.Equal("z", g[3, 2]);
+
+			// a format that holds braces is used as it is, not wrapped again
+			g.Cols[1].Format = "[{0}]";
+			Assert.Equal("[7]", g.GetDataDisplay(3, 1));
 		}
 
 		// counts grow and shrink, insert/remove shift rows, a removed column's data goes with it
@@ -63,6 +67,12 @@ namespace C1.Tests
 			g.Select(2, 2);
 			g.Rows.Count = 2;
 			Assert.Equal(1, g.Row);
+
+			// a row's caption is its cell in the fixed column; with none, no data cell is written
+			g.Cols.Fixed = 0;
+			g[1, 0] = "data";
+			g.Rows[1].Caption = "caption";
+			Assert.Equal("data", g[1, 0]);
 		}
 
 		// sorting moves whole rows and keeps equal keys in their order

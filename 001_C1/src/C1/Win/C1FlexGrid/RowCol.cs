@@ -305,9 +305,9 @@ namespace C1.Win.C1FlexGrid
 				_formatStr = null;		// formatStr = just the format part
 				if (_format != null && _format.Length > 0)
 				{
-                    // A format is kept as it is only if it starts with '{', ends with '}' and has
-                    // a ':'. Otherwise it is wrapped: "c" becomes "{0:c}".
-                    bool standardformat = (_format.StartsWith("{") && _format.EndsWith("}") && _format.IndexOf(':') > -1);
+                    // A format is kept as it is if it contains a '{'. Otherwise it is wrapped:
+                    // "c" becomes "{0:c}".
+                    bool standardformat = (_format.IndexOf('{') > -1);
 					_formatStr = standardformat ? _format : "{0:" + _format + "}";
 				}
 
@@ -864,7 +864,7 @@ namespace C1.Win.C1FlexGrid
 			{
 				if (_coll == null) return "";
 				GridModel grid = _coll._grid;
-				return (grid != null && grid._rows._fixed > 0)
+				return (grid != null && grid._cols._fixed > 0)
 					? grid.GetDataDisplay(this.SafeIndex, 0)
 					: "";
 			}
@@ -872,7 +872,7 @@ namespace C1.Win.C1FlexGrid
 			{
 				if (_coll == null) return;
 				GridModel grid = _coll._grid;
-				if (grid != null && grid._rows._fixed > 0)
+				if (grid != null && grid._cols._fixed > 0)
 					grid.SetData(this.SafeIndex, 0, value, false);
 			}
 		}
