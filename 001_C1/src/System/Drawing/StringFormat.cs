@@ -20,9 +20,9 @@ namespace System.Drawing
 
 		public object Clone()
 		{
-			// The copy gets default fields; the alignment, line alignment, trimming and flags of
-			// this instance are not carried over.
-			return new StringFormat();
+			// The copy carries over the alignment, line alignment, trimming and flags of
+			// this instance.
+			return MemberwiseClone();
 		}
 	}
 }
