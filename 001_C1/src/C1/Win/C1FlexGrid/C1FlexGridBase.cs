@@ -1220,7 +1220,7 @@ namespace C1.Win.C1FlexGrid
 					return;
 				}
 				int scroll = Cols[value].Left - Cols[min].Left;
-				int max = ((ScrollBar)ScrollBarHorz).Maximum - ClientRectangle.Width + 1;
+				int max = ScrollBarHorz.Maximum - ClientRectangle.Width + 1;
 				if (scroll > max)
 				{
 					scroll = max;
@@ -1255,7 +1255,7 @@ namespace C1.Win.C1FlexGrid
 					return;
 				}
 				int scroll = Rows[value].Top - Rows[min].Top;
-				int max = ((ScrollBar)ScrollBarVert).Maximum - ClientRectangle.Height + 1;
+				int max = ScrollBarVert.Maximum - ClientRectangle.Height + 1;
 				if (scroll > max)
 				{
 					scroll = max;
@@ -1651,10 +1651,10 @@ namespace C1.Win.C1FlexGrid
 			}
 
 			// make sure cell is not off to the bottom
-			int max = Rows.Fixed + Rows.Frozen;
-			if (row >= max)
+			int minRow = Rows.Fixed + Rows.Frozen;
+			if (row >= minRow)
 			{
-				int top = Rows[max].Top;
+				int top = Rows[minRow].Top;
 				if (r.Bottom > rc.Bottom)
 				{
 					r.Y -= r.Bottom - rc.Bottom;
@@ -2668,8 +2668,8 @@ namespace C1.Win.C1FlexGrid
 			// update scrollbars
 			ScrollSize = size;
 			UpdateViewRange();
-			((ScrollBar)ScrollBarVert).SmallChange = Rows.DefaultSize;
-			((ScrollBar)ScrollBarHorz).SmallChange = Cols.DefaultSize / 2;
+			ScrollBarVert.SmallChange = Rows.DefaultSize;
+			ScrollBarHorz.SmallChange = Cols.DefaultSize / 2;
 		}
 		internal GridSelHandler SelHandler
 		{
@@ -2881,7 +2881,7 @@ namespace C1.Win.C1FlexGrid
 			{
 				return item;
 			}
-			for (int i = (int)item + 1; i < coll.Count; i++)
+			for (int i = item + 1; i < coll.Count; i++)
 			{
 				if (coll[i].SizeDisplay > 0) return i;
 			}
@@ -3136,8 +3136,8 @@ namespace C1.Win.C1FlexGrid
 				return;
 			SortColEventArgs e = new SortColEventArgs(col, SortFlags.None);
 			Column c = Cols[col];
-			bool isddl = _grid._mouseSortCol != c || (c.Sort & SortFlags.Descending) != 0;
-			e.Order = isddl
+			bool ascending = _grid._mouseSortCol != c || (c.Sort & SortFlags.Descending) != 0;
+			e.Order = ascending
 				? (e.Order | SortFlags.Ascending) & ~SortFlags.Descending
 				: (e.Order | SortFlags.Descending) & ~SortFlags.Ascending;
 			if (BeforeSort != null)
@@ -3439,7 +3439,7 @@ namespace C1.Win.C1FlexGrid
 			{
 				Rectangle rcButton;
 				EditorTypeEnum etype = EditHandler.GetEditorType(row, col);
-				ButtonState buttonState = _flatStyle ? ButtonState.Normal : (ButtonState)1;
+				ButtonState buttonState = _flatStyle ? ButtonState.Normal : ButtonState.Normal;
 				switch (etype)
 				{
 					// drop-down editor
