@@ -1049,9 +1049,9 @@ namespace C1.Win.C1FlexGrid
 					{
 						for (int c = groupFrom; c <= groupTo; c++)
 						{
-							object null1 = GetData(r, c);
-							object null2 = GetData(bot, c);
-							if (Types.Compare(null1, null2) != 0)
+							object current = GetData(r, c);
+							object previous = GetData(bot, c);
+							if (Types.Compare(current, previous) != 0)
 							{
 								changed = true;
 								break;

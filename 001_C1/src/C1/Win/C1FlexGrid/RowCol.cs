@@ -1454,9 +1454,9 @@ namespace C1.Win.C1FlexGrid
 			if (indexNew < 0 || indexNew >= _items.Count)
 				throw new ArgumentException("Cannot move row/column, new index is out of range.");
 
-			RowCol zap = this[indexOld];
+			RowCol moved = this[indexOld];
 			_items.RemoveAt(indexOld);
-			_items.Insert(indexNew, zap);
+			_items.Insert(indexNew, moved);
 
 			SetDirty();
 		}
