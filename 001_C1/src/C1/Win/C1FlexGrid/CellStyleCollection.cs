@@ -156,7 +156,7 @@ namespace C1.Win.C1FlexGrid
 			// The 15 built-in styles are the nine named ones (Normal through GrandTotal) plus
 			// Subtotal0 to Subtotal5, created in that order by CreateStyleContext, so indexes 0 to
 			// 14 are always built-ins.
-			int stdStyles = 15;
+			int stdStyles = (int)CellStyleEnum.FirstCustomStyle;
 			if (index < stdStyles) 
 				throw new IndexOutOfRangeException("Can't remove built-in styles.");
 
@@ -207,7 +207,7 @@ namespace C1.Win.C1FlexGrid
 		/// </summary>
 		public void Clear()
 		{
-			int stdStyles = 15;
+			int stdStyles = (int)CellStyleEnum.FirstCustomStyle;
 			// Removing at index 15 each time shifts the next custom style down into that slot, so
 			// this empties the custom range from the front.
 			while (Count > stdStyles)

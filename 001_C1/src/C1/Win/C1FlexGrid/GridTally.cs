@@ -55,8 +55,7 @@ namespace C1.Win.C1FlexGrid
                         if (_cnt <= 1) return 0;
                         double avg = _sum / _cnt;
                         // Population variance as E[x²] - mean²; for 2 and 4, 20/2 - 3*3 = 1.
-                        double val = _sum2 / _cnt - (avg * avg);
-                        return val;
+                        return _sum2 / _cnt - (avg * avg);
                     }
                 case AggregateEnum.StdPop: return _cnt <= 1 ? 0 : Math.Sqrt(Value(AggregateEnum.VarPop));
                 // Sample variance rescales by n/(n-1); for 2 and 4, 1 * 2/1 = 2.

@@ -305,8 +305,7 @@ namespace C1.Win.C1FlexGrid
 		for (i = 0; i <= mxLevel; i++)
 		{
 			rcT = GetButtonRect(rc, i);
-			string sn  = string.Format("{0}", i+1);
-			s.Render(g, rcT, sn);
+			s.Render(g, rcT, string.Format("{0}", i+1));
 		}
 
 		// draw all button

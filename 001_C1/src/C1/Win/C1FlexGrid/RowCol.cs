@@ -1613,7 +1613,7 @@ namespace C1.Win.C1FlexGrid
 			if (pos < 0 || hi == 0) return -1;
 
 			RowCol rc;
-			rc = (RowCol) this[hi-1];
+			rc = this[hi-1];
 			if (pos > rc.End) return -100;
 			// The end of the last item counts as inside it.
 			if (pos >= rc.Beg) return hi-1;
@@ -1621,7 +1621,7 @@ namespace C1.Win.C1FlexGrid
 			for (;;)
 			{
 				int mid = (lo + hi)/2;
-				rc = (RowCol) this[mid];
+				rc = this[mid];
 				int beg = rc.Beg;
 
 				if (beg > pos) hi = mid; 

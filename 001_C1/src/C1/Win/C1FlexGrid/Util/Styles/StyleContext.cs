@@ -120,8 +120,7 @@ namespace C1.Win.C1FlexGrid.Util.Styles
 		/// </summary>
 		public virtual void NotifyChange(Style s)
 		{
-			StyleEventArgs args = new StyleEventArgs(s);
-			OnStyleChanged(args);
+			OnStyleChanged(new StyleEventArgs(s));
 		}
 
 		//-------------------------------------------------------------
