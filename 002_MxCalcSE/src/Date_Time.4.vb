@@ -159,10 +159,9 @@ Partial Public Class Date_Time
                 Case "Menu_13"
                     Dim hwnd As IntPtr
                     Panel_Menu.Visible = False
-                    ' The window is looked up by its title. Show command 6 is the Win32 minimize
-                    ' command.
+                    ' The window is looked up by its title.
                     hwnd = FindWindow(Nothing, (Me.Text))
-                    ShowWindow(hwnd, 6)
+                    ShowWindow(hwnd, SW_MINIMIZE)
             End Select
         Catch ex As Exception
 

@@ -1293,9 +1293,9 @@ Public Class Equation_Solver
 
                 Case "Menu_13"  'Minimize
                     Panel_Menu.Visible = False
-                    Dim tmp_a As IntPtr = FindWindow(Nothing, Me.Text)
-                    ' 6 is the Win32 SW_MINIMIZE command; the window is found by its title.
-                    ShowWindow(tmp_a, 6)
+                    Dim hwnd As IntPtr = FindWindow(Nothing, Me.Text)
+                    ' The window is found by its title.
+                    ShowWindow(hwnd, SW_MINIMIZE)
                     Exit Sub
 
                 Case Else

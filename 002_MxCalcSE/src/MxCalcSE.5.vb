@@ -413,11 +413,10 @@ Partial Public Class MxCalcSE
 					
 				Case "Menu_13"
 					Panel_Menu.Visible = False
-					Dim A As IntPtr
-					A = FindWindow(Nothing, Me.Text)
-					' 6 is the Win32 SW_MINIMIZE command. The window is found by this form's
-					' caption.
-					ShowWindow(A, 6)
+					Dim hwnd As IntPtr
+					hwnd = FindWindow(Nothing, Me.Text)
+					' The window is found by this form's caption.
+					ShowWindow(hwnd, SW_MINIMIZE)
 					Exit Sub
 				Case Else
 					Exit Sub

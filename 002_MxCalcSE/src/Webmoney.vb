@@ -1564,7 +1564,7 @@ Partial Public Class Webmoney
                     Me.Panel_Menu.Visible = False
                     Dim hwnd As IntPtr
                     hwnd = FindWindow(vbNullString, Me.Text)
-                    Call ShowWindow(hwnd, 6)
+                    Call ShowWindow(hwnd, SW_MINIMIZE)
                     Exit Sub
 
             End Select
