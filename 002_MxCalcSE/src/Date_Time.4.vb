@@ -365,38 +365,38 @@ Partial Public Class Date_Time
                     ' adds numerically because its left operand is already a Double. Non-numeric
                     ' text throws before any visibility changes, so the display stays as it was.
                     Time_Val = txt_RDay.Text * 3600 * 24 + txt_RHour.Text * 3600 + txt_RMin.Text * 60 + txt_RSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 1)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Hours)
                     ' Visibility changes only after the calculation has returned.
                     txt_RDay.Visible = False : txt_RHour.Visible = True : txt_RMin.Visible = True : txt_RSec.Visible = True
                 ElseIf txt_RHour.Visible = True And txt_RMin.Visible = True And txt_RSec.Visible = True Then
                     Time_Val = txt_RHour.Text * 3600 + txt_RMin.Text * 60 + txt_RSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 2)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Minutes)
                     txt_RDay.Visible = False : txt_RHour.Visible = False : txt_RMin.Visible = True : txt_RSec.Visible = True
                 ElseIf txt_RMin.Visible = True And txt_RSec.Visible = True Then
                     Time_Val = txt_RMin.Text * 60 + txt_RSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 3)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Seconds)
                     txt_RDay.Visible = False : txt_RHour.Visible = False : txt_RMin.Visible = False : txt_RSec.Visible = True
                 ElseIf txt_RSec.Visible = True Then
                     Time_Val = txt_RSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 0)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Days)
                     txt_RDay.Visible = True : txt_RHour.Visible = True : txt_RMin.Visible = True : txt_RSec.Visible = True
                 End If
             Else
                 If txt_RDay.Visible = True And txt_RHour.Visible = True And txt_RMin.Visible = True And txt_RSec.Visible = True Then
                     Time_Val = txt_RDay.Text * 3600 * 24 + txt_RHour.Text * 3600 + txt_RMin.Text * 60 + txt_RSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 1)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Hours)
                     txt_RDay.Visible = False : txt_RHour.Visible = True : txt_RMin.Visible = True : txt_RSec.Visible = True
                 ElseIf txt_RHour.Visible = True And txt_RMin.Visible = True And txt_RSec.Visible = True Then
                     Time_Val = txt_RHour.Text * 3600 + txt_RMin.Text * 60 + txt_RSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 2)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Minutes)
                     txt_RDay.Visible = False : txt_RHour.Visible = False : txt_RMin.Visible = True : txt_RSec.Visible = True
                 ElseIf txt_RMin.Visible = True And txt_RSec.Visible = True Then
                     Time_Val = txt_RMin.Text * 60 + txt_RSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 3)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Seconds)
                     txt_RDay.Visible = False : txt_RHour.Visible = False : txt_RMin.Visible = False : txt_RSec.Visible = True
                 ElseIf txt_RSec.Visible = True Then
                     Time_Val = txt_RSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 0)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Days)
                     txt_RDay.Visible = True : txt_RHour.Visible = True : txt_RMin.Visible = True : txt_RSec.Visible = True
                 End If
             End If
@@ -418,37 +418,37 @@ Partial Public Class Date_Time
             If (bool_Time = False) Then
                 If txt_TYear.Visible = True And txt_THour.Visible = True And txt_TMin.Visible = True And txt_TSec.Visible = True Then
                     Time_Val = txt_tTDay.Text * 3600 * 24 + txt_tTHour.Text * 3600 + txt_tTMin.Text * 60 + txt_tTSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 1)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Hours)
                     txt_TYear.Visible = False : txt_THour.Visible = True : txt_TMin.Visible = True : txt_TSec.Visible = True
                 ElseIf txt_THour.Visible = True And txt_TMin.Visible = True And txt_TSec.Visible = True Then
                     Time_Val = txt_tTHour.Text * 3600 + txt_tTMin.Text * 60 + txt_tTSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 2)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Minutes)
                     txt_THour.Visible = False : txt_TMin.Visible = True : txt_TSec.Visible = True
                 ElseIf txt_TMin.Visible = True And txt_TSec.Visible = True Then
                     Time_Val = txt_tTMin.Text * 60 + txt_tTSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 3)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Seconds)
                     txt_TMin.Visible = False : txt_TSec.Visible = True
                 ElseIf txt_TSec.Visible = True Then
                     Time_Val = txt_tTSec.Text
-                    arr_temp = _Date.Intreval_Calc(Time_Val, 0)
+                    arr_temp = _Date.Intreval_Calc(Time_Val, ReferencedDurationUnits.Days)
                     txt_TYear.Visible = True : txt_THour.Visible = True : txt_TMin.Visible = True : txt_TSec.Visible = True
                 End If
             Else
                 If txt_tTDay.Visible = True And txt_tTHour.Visible = True And txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
                     Time_Val = txt_tTDay.Text * 3600 * 24 + txt_tTHour.Text * 3600 + txt_tTMin.Text * 60 + txt_tTSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 1)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Hours)
                     txt_tTDay.Visible = False : txt_tTHour.Visible = True : txt_tTMin.Visible = True : txt_tTSec.Visible = True
                 ElseIf txt_tTHour.Visible = True And txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
                     Time_Val = txt_tTHour.Text * 3600 + txt_tTMin.Text * 60 + txt_tTSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 2)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Minutes)
                     txt_tTHour.Visible = False : txt_tTMin.Visible = True : txt_tTSec.Visible = True
                 ElseIf txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
                     Time_Val = txt_tTMin.Text * 60 + txt_tTSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 3)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Seconds)
                     txt_tTMin.Visible = False : txt_tTSec.Visible = True
                 ElseIf txt_tTSec.Visible = True Then
                     Time_Val = txt_tTSec.Text
-                    arr_temp = _Date.Time_Diff(Time_Val, 0)
+                    arr_temp = _Date.Time_Diff(Time_Val, ReferencedDurationUnits.Days)
                     txt_tTDay.Visible = True : txt_tTHour.Visible = True : txt_tTMin.Visible = True : txt_tTSec.Visible = True
                 End If
             End If

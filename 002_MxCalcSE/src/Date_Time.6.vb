@@ -76,18 +76,18 @@ Partial Public Class Date_Time
                 ElseIf txt_tTSec.Visible = True Then
                     t_rs = CDbl(txt_tTSec.Text)
                 End If
-                ' The last Time_Diff argument is 0 to 3, picked by how many start fields are
-                ' visible: days, hours, minutes, then seconds only.
+                ' The last Time_Diff argument is the largest unit, picked by how many start fields
+                ' are visible: days, hours, minutes, then seconds only.
                 If txt_tFDay.Visible = True And txt_tFHour.Visible = True And txt_tFMin.Visible = True And txt_tFSec.Visible = True Then
                     ' The interval is negated, so the start time is the end time minus the
                     ' interval. btn_ToCalc_Click passes it unnegated.
-                    arr_temp = _Date.Time_Diff(-rs, t_rs, 0)
+                    arr_temp = _Date.Time_Diff(-rs, t_rs, ReferencedDurationUnits.Days)
                 ElseIf txt_tFHour.Visible = True And txt_tFMin.Visible = True And txt_tFSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(-rs, t_rs, 1)
+                    arr_temp = _Date.Time_Diff(-rs, t_rs, ReferencedDurationUnits.Hours)
                 ElseIf txt_tFMin.Visible = True And txt_tFSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(-rs, t_rs, 2)
+                    arr_temp = _Date.Time_Diff(-rs, t_rs, ReferencedDurationUnits.Minutes)
                 ElseIf txt_tFSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(-rs, t_rs, 3)
+                    arr_temp = _Date.Time_Diff(-rs, t_rs, ReferencedDurationUnits.Seconds)
                 End If
                 txt_tFDay.Text = arr_temp(0)
                 txt_tFHour.Text = arr_temp(1)
@@ -160,16 +160,16 @@ Partial Public Class Date_Time
                 ElseIf txt_tFSec.Visible = True Then
                     rs2 = CDbl(txt_tFSec.Text)
                 End If
-                ' The result mode, 0 to 3, follows which end fields are visible, the same way
+                ' The result's largest unit follows which end fields are visible, the same way
                 ' btn_FromCalc_Click uses the start fields.
                 If txt_tTDay.Visible = True And txt_tTHour.Visible = True And txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(rs1, rs2, 0)
+                    arr_temp = _Date.Time_Diff(rs1, rs2, ReferencedDurationUnits.Days)
                 ElseIf txt_tTHour.Visible = True And txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(rs1, rs2, 1)
+                    arr_temp = _Date.Time_Diff(rs1, rs2, ReferencedDurationUnits.Hours)
                 ElseIf txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(rs1, rs2, 2)
+                    arr_temp = _Date.Time_Diff(rs1, rs2, ReferencedDurationUnits.Minutes)
                 ElseIf txt_tTSec.Visible = True Then
-                    arr_temp = _Date.Time_Diff(rs1, rs2, 3)
+                    arr_temp = _Date.Time_Diff(rs1, rs2, ReferencedDurationUnits.Seconds)
                 End If
                 txt_tTDay.Text = arr_temp(0)
                 txt_tTHour.Text = arr_temp(1)
