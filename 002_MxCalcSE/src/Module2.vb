@@ -282,13 +282,12 @@ Module Module2
     Public Sub sound_play()
         Dim ss As sound
         Dim filename As String
-        ' These cases match the Sound_Type values: Loud = 0, Soft = 1, None = 2.
         Select Case Pref_Sound
-            Case 0
+            Case Sound_Type.Loud
                 filename = "\Loud"
-            Case 1
+            Case Sound_Type.Soft
                 filename = "\Soft"
-            Case 2 ' Silient
+            Case Sound_Type.None ' Silient
                 Exit Sub
         End Select
         ' AppPath returns the directory without a trailing separator, which is why both file names

@@ -74,10 +74,10 @@ Partial Public Class MxCalcSE
                 Dim Gtp As Point
 
 
-                ' Matrix_btnClicked is set in Stats_Click: 0 create (Matrix_2), 1 copy (Matrix_3),
-                ' 2 resize (Matrix_4). Value 3 from Matrix_5 matches no case here.
+                ' Matrix_btnClicked is set in Stats_Click: create (Matrix_2), copy (Matrix_3),
+                ' resize (Matrix_4). Delete_matrix from Matrix_5 matches no case here.
                 Select Case Matrix_btnClicked
-                    Case 0 'create matrix
+                    Case Matrix_Operation.New_Matrix 'create matrix
                         ' Gtp starts as an empty Point, so Offset leaves X = rows and Y = columns.
                         ' For example, 3 rows and 4 columns store Point(3, 4) under the current
                         ' combo text in CmbMatrix.
@@ -86,7 +86,7 @@ Partial Public Class MxCalcSE
                         CmbMatrix.Item(cmb_Matrix.Text) = Gtp
 
                         _NewMatrix()
-                    Case 2 'resize matrix
+                    Case Matrix_Operation.Resize_matrix 'resize matrix
                         Gtp.Offset(CInt(Row_UpDown.Value), CInt(Column_UpDown.Value))
 
                         CmbMatrix.Item(cmb_Matrix.Text) = Gtp
@@ -94,7 +94,7 @@ Partial Public Class MxCalcSE
 
                         _ResizeMatrix()
 
-                    Case 1 'copy matrix
+                    Case Matrix_Operation.Copy_Matrix 'copy matrix
                         ' The copy's size is its source's; the up-downs are hidden in this dialog.
                         Gtp = CmbMatrix.Item(C1FlexGrid3(0, C1FlexGrid3.ColSel))
 
@@ -443,26 +443,26 @@ Partial Public Class MxCalcSE
                     _Show_Matrix_Created()
 
                 Case "Matrix_2"
-                    Matrix_btnClicked = 0
+                    Matrix_btnClicked = Matrix_Operation.New_Matrix
 
                     Matrix_Size()
 
 
                 Case "Matrix_3"
-                    Matrix_btnClicked = 1
+                    Matrix_btnClicked = Matrix_Operation.Copy_Matrix
                     Copy_Matrix()
 
                 Case "Matrix_4"
 
 
-                    Matrix_btnClicked = 2
+                    Matrix_btnClicked = Matrix_Operation.Resize_matrix
                     Resize_Matrix()
 
                 Case "Matrix_5"
                     ' The line continuation makes only the assignment conditional. _DeleteMatrix
                     ' is called whether or not C1FlexGrid3 has focus.
                     If C1FlexGrid3.Focused Then _
-                    Matrix_btnClicked = 3
+                    Matrix_btnClicked = Matrix_Operation.Delete_matrix
 
                     _DeleteMatrix()
             End Select

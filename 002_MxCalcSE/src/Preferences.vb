@@ -18,9 +18,9 @@ Public Class Preferences
     End Sub
 
     Private Sub Preferences_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Curr_Skin = 0 Then
+        If Curr_Skin = Skin.Green Then
             Me.BackColor = Color.FromArgb(228, 238, 239)
-        ElseIf Curr_Skin = 1 Then
+        ElseIf Curr_Skin = Skin.Gray Then
             Me.BackColor = Color.FromArgb(229, 229, 229)
         End If
         rdoGreen.Checked = (Curr_Skin = Skin.Green)
@@ -92,9 +92,9 @@ Public Class Preferences
         frm.Controls.Remove(menu)
         frm.Create_Keypad()
         frm.Create_Menu()
-        If Curr_Skin = 0 Then
+        If Curr_Skin = Skin.Green Then
             frm.apply_style(Color.FromArgb(82, 118, 135))
-        ElseIf Curr_Skin = 1 Then
+        ElseIf Curr_Skin = Skin.Gray Then
             frm.apply_style(Color.FromArgb(128, 128, 128))
         End If
         frm.Load_buttons()

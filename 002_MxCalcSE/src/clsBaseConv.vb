@@ -323,19 +323,19 @@ Public Class clsBaseConv
         Dim k As Integer
         Select Case tbit
             Case 0
-                If val > 9223372036854775807 And InStr(val, "E") = 0 Then
+                If val > LONG_MAXVALUE And InStr(val, "E") = 0 Then
                     val = Get_Remainder(arr_main(k), 256)
                 Else
                     val = val Mod 256
                 End If
             Case 1
-                If val > 9223372036854775807 And InStr(val, "E") = 0 Then
+                If val > LONG_MAXVALUE And InStr(val, "E") = 0 Then
                     val = Get_Remainder(val, 65536)
                 Else
                     val = val Mod 65536
                 End If
             Case 2
-                If val > 9223372036854775807 And InStr(val, "E") = 0 Then
+                If val > LONG_MAXVALUE And InStr(val, "E") = 0 Then
                     val = Get_Remainder(val, 4294967296)
                 Else
                     val = val Mod 4294967296

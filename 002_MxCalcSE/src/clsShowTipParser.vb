@@ -539,7 +539,7 @@ ErrorHandler:
         'setting up the tokens
         'note that we are indirectly defining the order here as well!
         ' eg: 'xx' will be recognized before 'x', thus defining the order
-        ReDim mTokenSymbols(22)
+        ReDim mTokenSymbols(ParserTokens.TOK_LAST)
         ' Matching order comes from the enum values that GetToken uses as indexes, not from the
         ' order of these assignments.
         mTokenSymbols(ParserTokens.TOK_ADD) = "+"
@@ -554,7 +554,7 @@ ErrorHandler:
         mTokenSymbols(ParserTokens.TOK_PERCENT) = "%"
         ' The argument separator is matched against this exact character, so no other character is
         ' returned as TOK_COMA.
-        mTokenSymbols(ParserTokens.TOK_COMA) = "" & ChrW(184) & ""
+        mTokenSymbols(ParserTokens.TOK_COMA) = COMMA
         mTokenSymbols(ParserTokens.TOK_OPEN_PARENTHESES_MATRIX) = "["
         mTokenSymbols(ParserTokens.TOK_CLOSE_PARENTHESES_MATRIX) = "]"
         mTokenSymbols(ParserTokens.TOK_AND) = "and"
