@@ -140,7 +140,7 @@ Partial Public Class Date_Time
     End Sub
 
     Private Sub Load_Data_DateTime()
-        Dim Int_Reval() As String
+        Dim arr_Intreval() As String
         If bool_Time = False Then ' Date
             ' Each setting is a comma-separated list. Here it is day, month, year, hour, minute
             ' and second in box order. A value with fewer than six fields throws
@@ -162,32 +162,32 @@ Partial Public Class Date_Time
             txt_TSec.Text = str_TDate(5)
 
 
-            Int_Reval = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "dateintreval").Split(",")
+            arr_Intreval = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "dateintreval").Split(",")
             Dim Intrevalitems As String = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "dateintrevalitems")
             ' The item count says how many trailing units are stored. Missing leading units have
             ' their boxes hidden, and the values shift to index 0. For example, count "2" with
             ' "15,30" gives minutes 15 and seconds 30. Any other count leaves every box unchanged
             ' and visible. This routine only hides boxes and never shows them again.
             If Intrevalitems = "4" Then
-                txt_RDay.Text = Int_Reval(0)
-                txt_RHour.Text = Int_Reval(1)
-                txt_RMin.Text = Int_Reval(2)
-                txt_RSec.Text = Int_Reval(3)
+                txt_RDay.Text = arr_Intreval(0)
+                txt_RHour.Text = arr_Intreval(1)
+                txt_RMin.Text = arr_Intreval(2)
+                txt_RSec.Text = arr_Intreval(3)
             ElseIf Intrevalitems = "3" Then
                 txt_RDay.Visible = False
-                txt_RHour.Text = Int_Reval(0)
-                txt_RMin.Text = Int_Reval(1)
-                txt_RSec.Text = Int_Reval(2)
+                txt_RHour.Text = arr_Intreval(0)
+                txt_RMin.Text = arr_Intreval(1)
+                txt_RSec.Text = arr_Intreval(2)
             ElseIf Intrevalitems = "2" Then
                 txt_RDay.Visible = False
                 txt_RHour.Visible = False
-                txt_RMin.Text = Int_Reval(0)
-                txt_RSec.Text = Int_Reval(1)
+                txt_RMin.Text = arr_Intreval(0)
+                txt_RSec.Text = arr_Intreval(1)
             ElseIf Intrevalitems = "1" Then
                 txt_RDay.Visible = False
                 txt_RHour.Visible = False
                 txt_RMin.Visible = False
-                txt_RSec.Text = Int_Reval(0)
+                txt_RSec.Text = arr_Intreval(0)
             End If
             Arrange_RControl()
             txt_FDay.Focus()
@@ -245,30 +245,30 @@ Partial Public Class Date_Time
             End If
             Arrange_tTControl()
 
-            ' Int_Reval is shared with the date branch. Only one branch runs per load, so the
+            ' arr_Intreval is shared with the date branch. Only one branch runs per load, so the
             ' interval boxes get either the date intervals or the time intervals.
-            Int_Reval = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "timeintreval").Split(",")
+            arr_Intreval = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "timeintreval").Split(",")
             Dim timeintrevalitems As String = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "timeintrevalitems")
             If timeintrevalitems = "4" Then
-                txt_RDay.Text = Int_Reval(0)
-                txt_RHour.Text = Int_Reval(1)
-                txt_RMin.Text = Int_Reval(2)
-                txt_RSec.Text = Int_Reval(3)
+                txt_RDay.Text = arr_Intreval(0)
+                txt_RHour.Text = arr_Intreval(1)
+                txt_RMin.Text = arr_Intreval(2)
+                txt_RSec.Text = arr_Intreval(3)
             ElseIf timeintrevalitems = "3" Then
                 txt_RDay.Visible = False
-                txt_RHour.Text = Int_Reval(0)
-                txt_RMin.Text = Int_Reval(1)
-                txt_RSec.Text = Int_Reval(2)
+                txt_RHour.Text = arr_Intreval(0)
+                txt_RMin.Text = arr_Intreval(1)
+                txt_RSec.Text = arr_Intreval(2)
             ElseIf timeintrevalitems = "2" Then
                 txt_RDay.Visible = False
                 txt_RHour.Visible = False
-                txt_RMin.Text = Int_Reval(0)
-                txt_RSec.Text = Int_Reval(1)
+                txt_RMin.Text = arr_Intreval(0)
+                txt_RSec.Text = arr_Intreval(1)
             ElseIf timeintrevalitems = "1" Then
                 txt_RDay.Visible = False
                 txt_RHour.Visible = False
                 txt_RMin.Visible = False
-                txt_RSec.Text = Int_Reval(0)
+                txt_RSec.Text = arr_Intreval(0)
             End If
             Arrange_RControl()
             txt_RSec.Focus()

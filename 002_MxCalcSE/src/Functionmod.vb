@@ -18,7 +18,7 @@ Module Functionmod
 #Region "    Statistics  "
 	Public Function SD() As Double
 		Dim i As Short
-		Dim answer, crap As Double
+		Dim answer, variance As Double
 
 		' MEAN is re-evaluated for every element. The Short counter limits the data set to
 		' about 32 thousand values.
@@ -26,21 +26,21 @@ Module Functionmod
 			answer += PowFunc((Stat_Data(i) - MEAN), 2)
 		Next i
 
-		crap = answer / N_VAlUE()
-		Return SqrtFunc(crap)
+		variance = answer / N_VAlUE()
+		Return SqrtFunc(variance)
 	End Function
 
 	Public Function SSD() As Double
 		Dim i As Short
-		Dim answer, crap As Double
+		Dim answer, variance As Double
 
 		For i = 0 To N_VAlUE() - 1
 			answer += PowFunc((Stat_Data(i) - MEAN), 2)
 		Next i
 
 		' This is the sample form (n - 1). With one value it is 0/0, giving NaN.
-		crap = answer / (N_VAlUE() - 1)
-		Return SqrtFunc(crap)
+		variance = answer / (N_VAlUE() - 1)
+		Return SqrtFunc(variance)
 	End Function
 
 	Public Function MEAN() As Double

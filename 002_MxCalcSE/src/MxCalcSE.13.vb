@@ -397,7 +397,7 @@ ee:
             DecryptText = strText
         End If
     End Function
-    Protected Overrides Sub OnKeyDown(ByVal keyg As System.Windows.Forms.KeyEventArgs)
+    Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
 
     End Sub
 

@@ -219,10 +219,10 @@ Partial Public Class MxCalcSE
     Public Function Copy(ByVal srcBitmap As Bitmap, ByVal Top_X As Integer, ByVal Top_Y As Integer) As Bitmap
         Try
             Dim sRect As Rectangle = New Rectangle(Top_X, Top_Y, int_Width, int_Height)
-            Dim sourceBitmap As Bitmap = New Bitmap(int_Width, int_Height)
-            Dim tempGraphics As Graphics = Graphics.FromImage(sourceBitmap)
+            Dim destBitmap As Bitmap = New Bitmap(int_Width, int_Height)
+            Dim tempGraphics As Graphics = Graphics.FromImage(destBitmap)
             tempGraphics.DrawImage(srcBitmap, 0, 0, sRect, GraphicsUnit.Pixel)
-            Return sourceBitmap
+            Return destBitmap
         Catch ex As Exception
         End Try
     End Function
