@@ -396,9 +396,8 @@ Partial Public Class Date_Time
 
             Pref_DateTime = 1
             Dim str As String = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "fdate")
-            Dim str2 As String = clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "type")
             ' CDbl throws if the stored type is not numeric.
-            If CDbl(str2) = 0 Then
+            If CDbl(clsXML.Read_XML("\MxCalcData.xml", "DATETIME", "type")) = 0 Then
                 bool_Time = False
             Else
                 bool_Time = True

@@ -175,8 +175,6 @@ Partial Public Class Date_Time
     ''' skipped.
     ''' </summary>
     Private Sub Date_Time_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim myscreenwidth As Integer
-
         Try
             If bool_Initialize = False Then
                 Exit Sub
@@ -185,11 +183,9 @@ Partial Public Class Date_Time
             ' 320 wide). Any other size is ignored.
             If Me.Height = 294 And Me.Width = 240 Or Me.Height = 214 And Me.Width = 320 Then
 
-                myscreenwidth = Screen.PrimaryScreen.Bounds.Width
-
                 ' Orientation comes from the primary screen, not the form. If width and height are
                 ' equal, bool_Ptrt is left unchanged and no relayout runs.
-                If myscreenwidth > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height Then
+                If Screen.PrimaryScreen.Bounds.Width > System.Windows.Forms.Screen.PrimaryScreen.Bounds.Height Then
                     bool_Ptrt = False
                     Set_Location_Solver_NumericPad()
                 ElseIf Screen.PrimaryScreen.Bounds.Width < Screen.PrimaryScreen.Bounds.Height Then

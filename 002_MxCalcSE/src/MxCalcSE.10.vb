@@ -398,14 +398,11 @@ Partial Public Class MxCalcSE
 
     Private Sub Stats_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim Button As PictureButton
-        Dim ButtonStr As String
         Try
             sound_play()
             Button = sender
 
-            ButtonStr = Button.Text
-
-            Select Case ButtonStr
+            Select Case Button.Text
 
                 Case "Stats_0"
                     Back_Click()

@@ -52,10 +52,8 @@ Partial Public Class Webmoney
     dim numberFormatInfo as Globalization.NumberFormatInfo = Globalization.CultureInfo.CurrentCulture.NumberFormat
    dim decimalSeparator as string = numberformatinfo.NumberDecimalSeparator
     Private Function GetAppPath() As String
-        Dim strPath As String = String.Empty
-        strPath = System.IO.Path.GetDirectoryName( _
+        Return System.IO.Path.GetDirectoryName( _
           System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
-        Return strPath
     End Function
     Public Function GetcurrencyLatest() As String
         Dim CURRListTemp As String
@@ -71,9 +69,7 @@ Partial Public Class Webmoney
         Loop While i <= 132
 
         CurrURL = "http://finance.yahoo.com/d/quotes.csv?f=sl1d1t1c1ohgv&e=.csv&s=" & CURRListTemp
-        Dim CurrTableWeb As String
-        CurrTableWeb = RequestWebData(CurrURL)
-        Return CurrTableWeb
+        Return RequestWebData(CurrURL)
     End Function
 
     Private Sub RateParser(ByVal RatetableWeb As String)
@@ -211,8 +207,7 @@ Partial Public Class Webmoney
             updt_time = clsXML.Read_XML("\MxCalcData.xml", "CURRENCY", "updatetime")
         End If
         updt_time = updt_time.Replace(vbNullChar, "")
-        Dim stringre As String = clsXML.Read_XML("\MxCalcData.xml", "CURRENCY", "currval")
-        Dim valstr() As String = stringre.Split(",")
+        Dim valstr() As String = clsXML.Read_XML("\MxCalcData.xml", "CURRENCY", "currval").Split(",")
         TextBox1.Text = valstr(0).Replace(".", decimalSeparator)
         TextBox2.Text = valstr(1).Replace(".", decimalSeparator)
         TextBox3.Text = valstr(2).Replace(".", decimalSeparator)
@@ -581,7 +576,7 @@ Partial Public Class Webmoney
 
             Dim destBitmap As Bitmap = New Bitmap(int_width, int_height)
             Dim g As Graphics = Graphics.FromImage(destBitmap)
-            g.DrawImage(CType(srcBitmap, Bitmap), 0, 0, RCopy, GraphicsUnit.Pixel)
+            g.DrawImage(srcBitmap, 0, 0, RCopy, GraphicsUnit.Pixel)
             g.Dispose()
             Return destBitmap
         Catch ex As Exception
@@ -849,8 +844,7 @@ Partial Public Class Webmoney
         Try
             ' The rate is looked up by the three-letter code. If reading or parsing fails, the
             ' function returns 0, and a 0 factor later produces Infinity or NaN in the divisions.
-            Dim d1 As Double = return_value(clsXML.Read_XML("\MxCalcSECurrency.xml", "Currency", str), 1)
-            Return d1
+            Return return_value(clsXML.Read_XML("\MxCalcSECurrency.xml", "Currency", str), 1)
         Catch ex As Exception
             Exit Function
         End Try

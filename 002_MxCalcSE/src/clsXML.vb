@@ -25,9 +25,8 @@ Public Class clsXML
                 Do While reader.Read
                     If StrComp(reader.Name, node) = 0 Then
                         ' The reader is closed here because the GoTo skips the Close below.
-                        Dim tmp_string1 As String = reader.ReadElementString
+                        tmp_string = reader.ReadElementString
                         reader.Close()
-                        tmp_string = tmp_string1
                         GoTo 1
                     End If
                 Loop

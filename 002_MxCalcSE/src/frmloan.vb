@@ -285,7 +285,7 @@ Public Class frmloan
     Private Sub txt_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtprincipal.KeyPress, txtinterest.KeyPress, txtyears.KeyPress
 
         Dim txt_temp As TextBox = CType(sender, TextBox)
-        Dim strKeyChar As String = CType(e.KeyChar.ToString, String)
+        Dim strKeyChar As String = e.KeyChar.ToString
 
         If Char.IsDigit(e.KeyChar) Then
             'If KeyChar is an digit, leaves here

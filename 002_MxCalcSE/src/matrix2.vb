@@ -453,7 +453,7 @@ Friend Class matrix2
                 ' Inverse is the adjoint divided by the determinant, rounded to 2 places. Example:
                 ' [[2,1],[4,3]] has determinant 2 and adjoint [[3,-1],[-4,2]], giving
                 ' [[1.5,-0.5],[-2,1]].
-                Me.MatrixData(i, j) = System.Math.Round((CDbl(a.GetData(i, j)) / temp_double), 2)
+                Me.MatrixData(i, j) = System.Math.Round((a.GetData(i, j) / temp_double), 2)
             Next
         Next
     End Sub
