@@ -255,6 +255,8 @@ Partial Public Class Date_Time
 
         ' The menu button is cut from a second sprite sheet, so the bitmap variables are reloaded
         ' after all the other keys are done.
+        If bmp_FuncNormal IsNot Nothing Then bmp_FuncNormal.Dispose()
+        If bmp_FuncPressed IsNot Nothing Then bmp_FuncPressed.Dispose()
         If Curr_Skin = 0 Then
             bmp_FuncNormal = New System.Drawing.Bitmap(AppPath() & "/MxCalc_Potrait.gif")
             bmp_FuncPressed = New System.Drawing.Bitmap(AppPath() & "/MxCalc_PotraitPressed.gif")
@@ -274,6 +276,8 @@ Partial Public Class Date_Time
         btn_Keypad(4).ForeColor = System.Drawing.Color.Black
         btn_Keypad(4).BackgroundImage = Copy(bmp_FuncNormal, int_X, int_Y)
         btn_Keypad(4).PressedImage = Copy(bmp_FuncPressed, int_X, int_Y)
+        If bmp_FuncNormal IsNot Nothing Then bmp_FuncNormal.Dispose()
+        If bmp_FuncPressed IsNot Nothing Then bmp_FuncPressed.Dispose()
 
         ' These overwrite the numeric labels from the loop above; KeyPad_Click treats "0", the
         ' decimal separator and "+/-" as entry keys.
@@ -340,7 +344,7 @@ Partial Public Class Date_Time
                     Move_Cursor_Right()
             End Select
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     ''' <summary>
