@@ -83,7 +83,7 @@ Partial Public Class Date_Time
                 End If
             End If
             ' This assumes a result of at least four entries. On a first call where no branch ran,
-            ' arr_temp is Nothing, and the error ends in the empty Catch.
+            ' arr_temp is Nothing, and the error ends in the Catch.
             txt_tFDay.Text = arr_temp(0)
             txt_tFHour.Text = arr_temp(1)
             txt_tFMin.Text = arr_temp(2)
@@ -91,6 +91,7 @@ Partial Public Class Date_Time
             ' Runs only after both the texts and the visibility are final.
             Call Arrange_tFControl()
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
 
         End Try
     End Sub
@@ -181,6 +182,7 @@ Partial Public Class Date_Time
                 txt_RSec.Text = arr_temp(3)
             End If
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
 
         End Try
     End Sub
