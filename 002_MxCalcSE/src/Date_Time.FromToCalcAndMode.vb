@@ -65,7 +65,7 @@ Partial Public Class Date_Time
                     rs = CDbl(txt_RSec.Text)
                 End If
                 ' Every CDbl here runs before any result field is written. Non-numeric text
-                ' throws, and the empty Catch leaves the start fields as they were.
+                ' throws, and the Catch reports the error and leaves the start fields as they were.
                 Dim t_rs As Double
                 If txt_tTDay.Visible = True And txt_tTHour.Visible = True And txt_tTMin.Visible = True And txt_tTSec.Visible = True Then
                     t_rs = CDbl(txt_tTDay.Text) * 3600 * 24 + CDbl(txt_tTHour.Text) * 3600 + CDbl(txt_tTMin.Text) * 60 + CDbl(txt_tTSec.Text)
@@ -95,6 +95,7 @@ Partial Public Class Date_Time
                 txt_tFSec.Text = arr_temp(3)
             End If
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -177,6 +178,7 @@ Partial Public Class Date_Time
                 txt_tTSec.Text = arr_temp(3)
             End If
         Catch ex As Exception
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Sub
 
