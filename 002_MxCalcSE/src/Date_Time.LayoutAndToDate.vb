@@ -218,10 +218,10 @@ Partial Public Class Date_Time
                     txt_TDay.SelectedText = ""
                 End If
 
-                ' Only a 30 or 31 is pulled to Max_Days for the month and year; smaller days are
-                ' not checked here.
-                If txt_TMonth.Text = 30 Or txt_TMonth.Text = 31 Then
-                    If txt_TMonth.Text <> _Date.Max_Days(txt_TDay.Text, txt_TYear.Text) Then
+                ' A day of 29, 30 or 31 is pulled down to Max_Days for the month and year when it
+                ' exceeds it; smaller days are not checked here.
+                If txt_TMonth.Text >= 29 Then
+                    If txt_TMonth.Text > _Date.Max_Days(txt_TDay.Text, txt_TYear.Text) Then
                         txt_TMonth.Text = _Date.Max_Days(txt_TDay.Text, txt_TYear.Text)
                     End If
                 End If
@@ -261,9 +261,9 @@ Partial Public Class Date_Time
                     txt_TMonth.Select(txt_TMonth.SelectionStart - 1, 1)
                     txt_TMonth.SelectedText = ""
                 End If
-                ' Changing the month can leave a 30 or 31 day out of range, so it is pulled to
+                ' Changing the month can leave the day out of range, so it is pulled to
                 ' Max_Days; other days stay as typed.
-                If txt_TDay.Text = 30 Or txt_TDay.Text = 31 Then
+                If txt_TDay.Text > _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text) Then
                     If txt_TDay.Text <> _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text) Then
                         txt_TDay.Text = _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text)
                     End If
