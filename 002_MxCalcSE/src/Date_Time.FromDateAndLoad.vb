@@ -18,10 +18,10 @@ Partial Public Class Date_Time
                     txt_FDay.SelectedText = ""
                 End If
 
-                ' Only 30 and 31 are pulled down to the month's length from Max_Days. A 29 is left
-                ' as it is.
-                If txt_FMonth.Text = 30 Or txt_FMonth.Text = 31 Then
-                    If txt_FMonth.Text <> _Date.Max_Days(txt_FDay.Text, txt_FYear.Text) Then
+                ' A day of 29, 30 or 31 is pulled down to the month's length from Max_Days when it
+                ' exceeds it.
+                If txt_FMonth.Text >= 29 Then
+                    If txt_FMonth.Text > _Date.Max_Days(txt_FDay.Text, txt_FYear.Text) Then
                         txt_FMonth.Text = _Date.Max_Days(txt_FDay.Text, txt_FYear.Text)
                     End If
                 End If
@@ -62,8 +62,8 @@ Partial Public Class Date_Time
                     txt_FMonth.SelectedText = ""
                 End If
 
-                If txt_FDay.Text = 30 Or txt_FDay.Text = 31 Then
-                    If txt_FDay.Text <> _Date.Max_Days(txt_FMonth.Text, txt_FYear.Text) Then
+                If txt_FDay.Text >= 29 Then
+                    If txt_FDay.Text > _Date.Max_Days(txt_FMonth.Text, txt_FYear.Text) Then
                         txt_FDay.Text = _Date.Max_Days(txt_FMonth.Text, txt_FYear.Text)
                     End If
                 End If
@@ -105,20 +105,20 @@ Partial Public Class Date_Time
             With e.Graphics
                 ' The fixed x positions fall in the gaps between the entry boxes. The y value 45
                 ' is the From row and 133 the To row, so moving a box means moving these too.
-                .DrawString(Separator, myFont, New SolidBrush(Color.White), 52, 45)
-                .DrawString(Separator, myFont, New SolidBrush(Color.White), 83, 45)
+                .DrawString(Separator, myFont, Brushes.White, 52, 45)
+                .DrawString(Separator, myFont, Brushes.White, 83, 45)
 
-                .DrawString("-", myFont, New SolidBrush(Color.White), 128, 45)
-                .DrawString(":", myFont, New SolidBrush(Color.White), 160, 45)
-                .DrawString(":", myFont, New SolidBrush(Color.White), 193, 45)
+                .DrawString("-", myFont, Brushes.White, 128, 45)
+                .DrawString(":", myFont, Brushes.White, 160, 45)
+                .DrawString(":", myFont, Brushes.White, 193, 45)
 
 
-                .DrawString(Separator, myFont, New SolidBrush(Color.White), 52, 133)
-                .DrawString(Separator, myFont, New SolidBrush(Color.White), 83, 133)
+                .DrawString(Separator, myFont, Brushes.White, 52, 133)
+                .DrawString(Separator, myFont, Brushes.White, 83, 133)
 
-                .DrawString("-", myFont, New SolidBrush(Color.White), 128, 133)
-                .DrawString(":", myFont, New SolidBrush(Color.White), 160, 133)
-                .DrawString(":", myFont, New SolidBrush(Color.White), 193, 133)
+                .DrawString("-", myFont, Brushes.White, 128, 133)
+                .DrawString(":", myFont, Brushes.White, 160, 133)
+                .DrawString(":", myFont, Brushes.White, 193, 133)
 
                 ' Two nested outlines give a 2-pixel frame. The fill starts one pixel inside the
                 ' inner outline, so it covers the interior without painting over the frame.
@@ -126,14 +126,17 @@ Partial Public Class Date_Time
                 .DrawRectangle(objPen, 4, 3, 188, 17)
                 .FillRectangle(bShad, 5, 4, 186, 15)
             End With
+            myFont.Dispose()
             myFont = New Font("Arial", 12, FontStyle.Bold)
             ' The title is drawn after the fill so that it stays on top of it.
             If bool_Time = False Then
-                e.Graphics.DrawString("Date Calculator", myFont, New SolidBrush(Color.White), 30, 2)
+                e.Graphics.DrawString("Date Calculator", myFont, Brushes.White, 30, 2)
             Else
-                e.Graphics.DrawString("Time Calculator", myFont, New SolidBrush(Color.White), 30, 2)
+                e.Graphics.DrawString("Time Calculator", myFont, Brushes.White, 30, 2)
             End If
             myFont.Dispose()
+            objPen.Dispose()
+            bShad.Dispose()
         Catch ex As Exception
 
         End Try
