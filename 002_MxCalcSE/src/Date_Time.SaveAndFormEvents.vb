@@ -116,6 +116,7 @@ Partial Public Class Date_Time
 
         Dim newbrush As Drawing.SolidBrush
         newbrush = New Drawing.SolidBrush(Me.BackColor)
+        Dim textbrush As New SolidBrush(Color.FromArgb(128, 128, 128))
 
         Dim firstGraphics1 As System.Drawing.Graphics = e.Graphics
         ' This clears the band behind the portrait title so a previous title does not show
@@ -123,19 +124,23 @@ Partial Public Class Date_Time
         firstGraphics1.FillRectangle(newbrush, 27, 253, 184, 28)
         If bool_Time = False Then
             If bool_Ptrt = True Then
-                firstGraphics1.DrawString("Date Calculator", newfont, New SolidBrush(Color.FromArgb(128, 128, 128)), 40, 255)
+                firstGraphics1.DrawString("Date Calculator", newfont, textbrush, 40, 255)
             Else
-                firstGraphics1.DrawString("Date Calculator", newfont, New SolidBrush(Color.FromArgb(128, 128, 128)), 85, 191)
+                firstGraphics1.DrawString("Date Calculator", newfont, textbrush, 85, 191)
             End If
         Else
             If bool_Ptrt = True Then
-                firstGraphics1.DrawString("Time Calculator", newfont, New SolidBrush(Color.FromArgb(128, 128, 128)), 40, 255)
+                firstGraphics1.DrawString("Time Calculator", newfont, textbrush, 40, 255)
             Else
-                firstGraphics1.DrawString("Time Calculator", newfont, New SolidBrush(Color.FromArgb(128, 128, 128)), 85, 191)
+                firstGraphics1.DrawString("Time Calculator", newfont, textbrush, 85, 191)
 
             End If
 
         End If
+        textbrush.Dispose()
+        newbrush.Dispose()
+        newfont1.Dispose()
+        newfont.Dispose()
     End Sub
 
 
