@@ -18,6 +18,7 @@ Public Class FuncClass
             For x = 0 To Val_N - 1
                 total = total + Math.Pow(stack_stats(x) - Mean(), 2)
             Next
+            If Val_N = 0 Then Throw New DivideByZeroException()
             SD = Math.Sqrt(total / Val_N)
         Catch
             _Error = True
@@ -35,6 +36,7 @@ Public Class FuncClass
             For x = 0 To Val_N - 1
                 total = total + Math.Pow(stack_stats(x) - Mean(), 2)
             Next
+            If Val_N = 1 Then Throw New DivideByZeroException()
             SSD = Math.Sqrt(total / (Val_N - 1))
         Catch
             _Error = True
@@ -44,6 +46,7 @@ Public Class FuncClass
     End Function
     Public Function Mean() As Double
         Try
+            If Val_N = 0 Then Throw New DivideByZeroException()
             Mean = SumX() / Val_N
         Catch
             _Error = True
@@ -92,6 +95,7 @@ Public Class FuncClass
             For x = 0 To Val_N - 1
                 total = total + Math.Abs(stack_stats(x) - Mean())
             Next
+            If Val_N = 0 Then Throw New DivideByZeroException()
             AVD = total / Val_N
         Catch
             _Error = True
@@ -242,7 +246,7 @@ Public Class FuncClass
             Else
                 Dim lngResult As Double
 
-                lngResult = val * fact(val - 1)
+                lngResult = Math.Abs(val) * fact(Math.Abs(val) - 1)
 
                 If bolNegate Then
                     fact = -lngResult
