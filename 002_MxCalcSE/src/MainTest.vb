@@ -30,6 +30,7 @@ Public Class MainTest
                         Dim paramInfo() As ParameterInfo = methInfo.GetParameters()
                         If (methInfo.IsStatic) AndAlso (methInfo.IsPublic) AndAlso (paramInfo.Length = 1) Then
                             If m_numTests = 31 Then
+                                m_showLine = showLineFunc
                                 Exit Sub
                             End If
                             m_tests(m_numTests) = New TestInfo
