@@ -315,6 +315,10 @@ Module Module2
     Public Function FindWindow(ByVal className As String, ByVal WindowsName As String) As IntPtr
     End Function
 
+    <DllImport("coredll.dll", EntryPoint:="CloseHandle")> _
+    Private Function CloseHandle(ByVal hObject As IntPtr) As Int32
+    End Function
+
     <DllImport("coredll.dll", EntryPoint:="ShowWindow")> _
     Public Function ShowWindow(ByVal hwnd As IntPtr, ByVal nCmdShow As Int32) As Int32
     End Function
@@ -340,7 +344,10 @@ Module Module2
         procInfo = New ProcessInfo()
 
         ' Opens MxCalc.htm in the device help viewer.
-        CreateProcess("peghelp.exe", "MxCalc.htm", System.IntPtr.Zero, System.IntPtr.Zero, 0, 0, System.IntPtr.Zero, System.IntPtr.Zero, si, procInfo)
+        If CreateProcess("peghelp.exe", "MxCalc.htm", System.IntPtr.Zero, System.IntPtr.Zero, 0, 0, System.IntPtr.Zero, System.IntPtr.Zero, si, procInfo) <> 0 Then
+            CloseHandle(procInfo.hProcess)
+            CloseHandle(procInfo.hThread)
+        End If
     End Sub
 
 #End Region

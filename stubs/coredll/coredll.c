@@ -1,6 +1,6 @@
 /*
- * Stand-in for coredll.dll, the Windows CE system library, with the five calls the calculator
- * imports from it (Module2.vb, MxCalcSE.vb). Built as libcoredll.so next to MxCalcSE.exe, where
+ * Stand-in for coredll.dll, the Windows CE system library, with the six calls the calculator
+ * imports from it (Module2.vb, MxCalcSE.vb, ProcessInfo.vb). Built as libcoredll.so next to MxCalcSE.exe, where
  * Mono finds it for "coredll.dll" and "coredll". Windows are X11 top-level windows here.
  */
 #include <stdio.h>
@@ -70,6 +70,12 @@ int CreateProcess(const char *imageName, const char *cmdLine, void *processAttri
 	void *currentDir, void *startupInfo, void *processInfo)
 {
 	fprintf(stderr, "CreateProcess: %s %s\n", imageName ? imageName : "", cmdLine ? cmdLine : "");
+	return 1;
+}
+
+/* CreateProcess above hands out no process or thread handle, so there is none to close. */
+int CloseHandle(intptr_t handle)
+{
 	return 1;
 }
 
