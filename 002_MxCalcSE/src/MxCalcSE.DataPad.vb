@@ -126,7 +126,7 @@ Partial Public Class MxCalcSE
 
     Private Sub C1FlexGrid1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
 
-        Select Case Asc(CStr(e.KeyValue))
+        Select Case e.KeyValue
 
             Case 13  ' ENTER
                 e.Handled = True
@@ -564,6 +564,9 @@ Partial Public Class MxCalcSE
             Left_Loc = Left_Loc + 39
 
         Next
+
+        ImgBmp.Dispose()
+        PressBmp.Dispose()
 
         ' The loop labelled buttons 13-15 as "10"-"12". These are relabelled so the keypad reads
         ' 1-9, 0, decimal separator, +/-.
