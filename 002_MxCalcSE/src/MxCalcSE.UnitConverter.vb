@@ -288,6 +288,8 @@ Partial Public Class MxCalcSE
         Unitbtn(2).ForeColor = Color.Black
         Unitbtn(2).BackgroundImage = Copy(btn_Normal, 163, 444)
         Unitbtn(2).PressedImage = Copy(btn_Pressed, 163, 444)
+        If btn_Normal IsNot Nothing Then btn_Normal.Dispose()
+        If btn_Pressed IsNot Nothing Then btn_Pressed.Dispose()
         ' Buttons 3 onward take their images from a different pair of bitmaps than buttons 0 to 2.
         If Curr_Skin = 0 Then
             btn_Normal = New Bitmap(AppPath() & "/MxCalc_Potrait.gif")
@@ -353,6 +355,8 @@ Partial Public Class MxCalcSE
         Unitbtn(9).ForeColor = Color.Black
         Unitbtn(9).BackgroundImage = Copy(btn_Normal, 192, 125)
         Unitbtn(9).PressedImage = Copy(btn_Pressed, 192, 125)
+        If btn_Normal IsNot Nothing Then btn_Normal.Dispose()
+        If btn_Pressed IsNot Nothing Then btn_Pressed.Dispose()
         If Curr_Skin = 0 Then
             Panel_Unit.BackColor = Color.FromArgb(82, 118, 135)
         ElseIf Curr_Skin = 1 Then
