@@ -177,9 +177,9 @@ Partial Public Class MxCalcSE
                     Case 7
                         clsXML.Write_XML(str_data, "UNITCONVERTER", "value", lbl_Property.Text & "@" & lbl_From.Text & "@" & txt_From.Text.Replace(decimalSeparator, ".") & "@" & lbl_To.Text & "@" & txt_To.Text.Replace(decimalSeparator, "."))
                     Case 6
-                        clsXML.Write_XML(str_data, "TIP", "value", txtVal.Text.Replace(".", decimalSeparator))
-                        clsXML.Write_XML(str_data, "TIP", "txt1", txt_Person.Text.Replace(".", decimalSeparator))
-                        clsXML.Write_XML(str_data, "TIP", "txt2", txt_Percent.Text.Replace(".", decimalSeparator))
+                        clsXML.Write_XML(str_data, "TIP", "value", txtVal.Text.Replace(decimalSeparator, "."))
+                        clsXML.Write_XML(str_data, "TIP", "txt1", txt_Person.Text.Replace(decimalSeparator, "."))
+                        clsXML.Write_XML(str_data, "TIP", "txt2", txt_Percent.Text.Replace(decimalSeparator, "."))
                 End Select
             End If
             ' Repeated here so matrix memory is cleared on closing even when lst_Category is -1 or
