@@ -189,6 +189,8 @@ Partial Public Class MxCalcSE
 		Menubtn(11).BackgroundImage = Copy(bmp, x, y)
 		Menubtn(11).PressedImage = Copy(bmp1, x, y)
 		
+		If bmp IsNot Nothing Then bmp.Dispose()
+		If bmp1 IsNot Nothing Then bmp1.Dispose()
 		If Curr_Skin = 0 Then
 			bmp = New Bitmap(AppPath() & "/MenuNext.gif")
 			bmp1 = New Bitmap(AppPath() & "/MenuNext_Pressed.gif")
@@ -215,6 +217,8 @@ Partial Public Class MxCalcSE
 			Menubtn(i).PressedImage = Copy(bmp1, x, y)
 			x = x + 77
 		Next i
+		If bmp IsNot Nothing Then bmp.Dispose()
+		If bmp1 IsNot Nothing Then bmp1.Dispose()
 		bool_Menu = True
 		Panel_Menu.Visible = False
 	End Sub
@@ -434,7 +438,8 @@ Partial Public Class MxCalcSE
 				txt_focus()
 			End If
 		Catch ex As Exception
-			
+			Panel_Menu.Visible = False
+			MessageBox.Show(ex.Message)
 		End Try
 		
 	End Sub
@@ -474,6 +479,8 @@ Partial Public Class MxCalcSE
 			x = x + 40
 			w = w + 40
 		Next i
+		If bmp IsNot Nothing Then bmp.Dispose()
+		If bmp1 IsNot Nothing Then bmp1.Dispose()
 	End Sub
 	Sub Hide_FunctionButton()
 		Dim j As Integer
@@ -591,6 +598,8 @@ Partial Public Class MxCalcSE
 			pbtn(41).ForeColor = Color.Black
 			pbtn(41).BackgroundImage = Copy(bmp, x, y)
 			pbtn(41).PressedImage = Copy(bmp1, x, y)
+			If bmp IsNot Nothing Then bmp.Dispose()
+			If bmp1 IsNot Nothing Then bmp1.Dispose()
 			
 			txtVal.Width = 236
 			
