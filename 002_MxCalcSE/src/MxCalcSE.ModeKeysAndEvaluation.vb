@@ -454,6 +454,7 @@ Partial Public Class MxCalcSE
             ' case, so it records nothing.
             Populate_DisplayValues()
         Catch ex As Exception
+            lbl_Answer.Text = "=  " & ex.Message
         End Try
     End Sub
     ''' <summary>
@@ -500,33 +501,33 @@ Partial Public Class MxCalcSE
     Private Sub Populate_DisplayValues()
         Select Case Category
             Case 1, 2, 3
-                ' Stores the entry at curr_mem, then shifts the later slots. The loop runs
+                ' Shifts the later slots, then stores the entry at curr_mem. The loop runs
                 ' downward so each slot is copied before it is overwritten. Index 4 is the highest
                 ' slot written, so each history array needs at least five elements.
-                arr_Math(curr_mem) = txtVal.Text
                 For i As Integer = 4 To curr_mem + 1 Step -1
                     arr_Math(i) = arr_Math(i - 1)
                 Next
+                arr_Math(curr_mem) = txtVal.Text
             Case 13
-                arr_BConv(curr_mem) = txtVal.Text
                 For i As Integer = 4 To curr_mem + 1 Step -1
                     arr_BConv(i) = arr_BConv(i - 1)
                 Next
+                arr_BConv(curr_mem) = txtVal.Text
             Case 4
-                arr_Fin(curr_mem) = txtVal.Text
                 For i As Integer = 4 To curr_mem + 1 Step -1
                     arr_Fin(i) = arr_Fin(i - 1)
                 Next
+                arr_Fin(curr_mem) = txtVal.Text
             Case 5
-                arr_Stats(curr_mem) = txtVal.Text
                 For i As Integer = 4 To curr_mem + 1 Step -1
                     arr_Stats(i) = arr_Stats(i - 1)
                 Next
+                arr_Stats(curr_mem) = txtVal.Text
             Case 11
-                arr_Matrix(curr_mem) = txtVal.Text
                 For i As Integer = 4 To curr_mem + 1 Step -1
                     arr_Matrix(i) = arr_Matrix(i - 1)
                 Next
+                arr_Matrix(curr_mem) = txtVal.Text
         End Select
     End Sub
 

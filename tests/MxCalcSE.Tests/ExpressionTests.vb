@@ -31,6 +31,14 @@ Public Class ExpressionTests
         Assert.Equal(Shown(expected), Answer())
     End Sub
 
+    ''' <summary>Each "=" puts its entry first in the history, so the memory key then shows the one before.</summary>
+    <Fact>
+    Public Sub History_KeepsTheEntryBefore()
+        Mode("Menu_0")
+        Press("1 + 1 = CLEAR 2 + 2 = Pic_Mem")
+        Assert.Equal("1+1", Ctl("txtVal").Text)
+    End Sub
+
     <Fact>
     Public Sub TrigInEachAngleMode()
         Mode("Menu_1")
