@@ -493,6 +493,8 @@ Partial Public Class MxCalcSE
         Tipbtn(0).ForeColor = Color.Black
         Tipbtn(0).BackgroundImage = Copy(bmp1, 164, 43)
         Tipbtn(0).PressedImage = Copy(bmp2, 164, 43)
+        If Not bmp1 Is Nothing Then bmp1.Dispose()
+        If Not bmp2 Is Nothing Then bmp2.Dispose()
 
 
         If Curr_Skin = 0 Then
@@ -522,6 +524,8 @@ Partial Public Class MxCalcSE
         Tipbtn(2).ForeColor = Color.Black
         Tipbtn(2).BackgroundImage = Copy(bmp1, 162, 293)
         Tipbtn(2).PressedImage = Copy(bmp2, 162, 293)
+        bmp1.Dispose()
+        bmp2.Dispose()
 
         If Curr_Skin = 0 Then
             Pnl_Tip.BackColor = Color.FromArgb(82, 118, 135)
