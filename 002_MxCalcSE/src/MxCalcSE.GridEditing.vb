@@ -352,13 +352,13 @@ Partial Public Class MxCalcSE
 
     Public Sub Apply_Style_GridMatrix()
         Dim style_row0 As C1.Win.C1FlexGrid.CellStyle
-        style_row0 = C1FlexGrid2.Cols(0).StyleNew
-        style_row0.BackColor = Color.CadetBlue
-        style_row0.ForeColor = Color.White
-        style_row0.TextEffect = C1.Win.C1FlexGrid.TextEffectEnum.Raised
         ' Column 0 and row 0 exist only when the grid has at least one row and column. An empty
         ' matrix grid gets only the border colours.
         If C1FlexGrid2.Cols.Count > 0 And C1FlexGrid2.Rows.Count > 0 Then
+            style_row0 = C1FlexGrid2.Cols(0).StyleNew
+            style_row0.BackColor = Color.CadetBlue
+            style_row0.ForeColor = Color.White
+            style_row0.TextEffect = C1.Win.C1FlexGrid.TextEffectEnum.Raised
             C1FlexGrid2.Cols(0).Width = 40
             C1FlexGrid2.Cols(0).Style = style_row0
             C1FlexGrid2.Rows(0).Style = style_row0
