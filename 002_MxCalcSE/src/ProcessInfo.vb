@@ -19,16 +19,20 @@ Public Class ProcessInfo
         ByVal si() As Byte, _
         ByVal pi As ProcessInfo) As Int32
 
+    Private Declare Function CloseHandle Lib "coredll.dll" (ByVal hObject As IntPtr) As Int32
 
     ''' <summary>
     ''' Starts peghelp.exe with "MxCalc12C.htm" as its command line. si is a 129-byte block (indices
-    ''' 0 to 128). The call's return value is not used.
+    ''' 0 to 128). On success the returned process and thread handles are closed.
     ''' </summary>
     Sub Help()
         Dim si(128) As Byte
         Dim pi As New ProcessInfo()
-        CreateProcess("peghelp.exe", "MxCalc12C.htm", IntPtr.Zero, IntPtr.Zero, 0, 0, _
-                      IntPtr.Zero, IntPtr.Zero, si, pi)
+        If CreateProcess("peghelp.exe", "MxCalc12C.htm", IntPtr.Zero, IntPtr.Zero, 0, 0, _
+                      IntPtr.Zero, IntPtr.Zero, si, pi) <> 0 Then
+            CloseHandle(pi.hThread)
+            CloseHandle(pi.hProcess)
+        End If
     End Sub 'Help
 
 End Class
