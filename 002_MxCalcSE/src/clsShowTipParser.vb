@@ -135,7 +135,7 @@ ErrorHandler:
 
             Select Case GetToken()
                 Case ParserTokens.TOK_OPEN_PARENTHESES, _
-                IsMultiplayer() 'found ( or whitespace or implied *
+                If(IsMultiplayer(), GetToken(), ParserTokens.TOK_OPEN_PARENTHESES) 'found ( or whitespace or implied *
                     ParseEXPO() 'parse expo. Note no skip of token
                     'here since there is no token..
                 Case ParserTokens.TOK_MULTIPLY 'found *
@@ -215,6 +215,7 @@ ErrorHandler:
                     Case Else ' no ) found
                         ' This routine's own handler catches the raised error, so parsing resumes
                         ' in the caller.
+                        If ParserErrorString = "" Then ParserErrorString = "')' Expected"
                         Err.Raise(vbObjectError + 512 + 3, , "')' Expected")
                 End Select
                 'any other token
@@ -306,8 +307,8 @@ ErrorHandler:
 
         'test for function
         If Not numFound Then
-            ' Every identifier is pushed on symbolArray whether or not a "(" follows it. Only a
-            ' matched ")" pops it.
+            ' Every identifier is pushed on symbolArray. A name without a following "(" is popped
+            ' at once; a call is popped by its matched ")".
             If IsLetter(Mid(mExpression, nextPosition, 1)) Then
                 nextPosition = nextPosition + 1
                 'read more symbol characters
@@ -398,6 +399,11 @@ ErrorHandler:
                     numFound = True
                 Else
                     'no arrayassignment here
+                    If ((UBound(symbolArray) > 0)) Then
+                        ReDim Preserve symbolArray(UBound(symbolArray) - 1)
+                    Else
+                        symbolArray(UBound(symbolArray)) = ""
+                    End If
                 End If
             Else
                 'test for matrix declaration
@@ -484,9 +490,9 @@ ErrorHandler:
 
         'find first matching token
         Dim token As Short
-        ' Only symbols 1 to 12 are tested, in enum order, and the first one whose text matches at
-        ' mPosition wins. Entries 13 to 22 of mTokenSymbols are not reached by this loop.
-        For token = ParserTokens.TOK_FIRST To ParserTokens.TOK_CLOSE_PARENTHESES_MATRIX
+        ' All symbols 1 to 22 are tested, in enum order, and the first one whose text matches at
+        ' mPosition wins.
+        For token = ParserTokens.TOK_FIRST To ParserTokens.TOK_LAST
             If Mid(mExpression, mPosition, Len(mTokenSymbols(token))) = mTokenSymbols(token) Then
                 tokenID = token
                 mLastTokenLength = Len(mTokenSymbols(token))

@@ -80,6 +80,10 @@ Public Class ExpressionTests
         Assert.Equal("nper", GetType(Calc).GetField("str_High", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
         Press("1 MID19")
         Assert.False(Ctl("Pic_TipTxt").Visible)
+        ' A second decimal point is no token: the hint stays away and the keys go on.
+        Press("2 . . 3")
+        Assert.False(Ctl("Pic_TipTxt").Visible)
+        Assert.EndsWith("2..3", Ctl("txtVal").Text)
     End Sub
 
     <Fact>
