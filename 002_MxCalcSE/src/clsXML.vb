@@ -19,12 +19,13 @@ Public Class clsXML
         ' With no resolver, external DTDs and entities are not fetched.
         reader.XmlResolver = Nothing
         reader.WhitespaceHandling = WhitespaceHandling.None
+        Try
 
         Do While reader.Read()
             If reader.NodeType = XmlNodeType.Element And StrComp(reader.Name, category) = 0 Then
                 Do While reader.Read
                     If StrComp(reader.Name, node) = 0 Then
-                        ' The reader is closed here because the GoTo skips the Close below.
+                        ' The reader is closed here before the GoTo; the Finally below closes it again harmlessly.
                         tmp_string = reader.ReadElementString
                         reader.Close()
                         GoTo 1
@@ -32,7 +33,9 @@ Public Class clsXML
                 Loop
             End If
         Loop
+        Finally
         reader.Close()
+        End Try
 1:
         Return tmp_string
 
