@@ -164,24 +164,24 @@ Public Class cls_Date
             Select Case index
                 Case 0
                     ReDim arr_temp(3)
-                    day = CDbl(tot_seconds) \ 86400        ' number of days
+                    day = (CDbl(tot_seconds) - (CDbl(tot_seconds) Mod 86400)) / 86400        ' number of days
                     day = day - (day - Math.Floor(day))
                     tot_seconds = (CDbl(tot_seconds) Mod 86400)      'temp mod number of days
-                    hr = CDbl(tot_seconds) \ 3600          ' number of hours
+                    hr = (CDbl(tot_seconds) - (CDbl(tot_seconds) Mod 3600)) / 3600          ' number of hours
                     hr = hr - (hr - Math.Floor(hr))
                     tot_seconds = (CDbl(tot_seconds) Mod 3600)    'temp mod number of hours
-                    min = CDbl(tot_seconds) \ 60           ' number of minutes
+                    min = (CDbl(tot_seconds) - (CDbl(tot_seconds) Mod 60)) / 60           ' number of minutes
                     min = min - (min - Math.Floor(min))
                     sec = (CDbl(tot_seconds) Mod 60)       ' number of seconds
                 Case 1
-                    hr = CDbl(tot_seconds) \ 3600          ' number of hours
+                    hr = (CDbl(tot_seconds) - (CDbl(tot_seconds) Mod 3600)) / 3600          ' number of hours
                     hr = hr - (hr - Math.Floor(hr))
                     tot_seconds = (CDbl(tot_seconds) Mod 3600)    'temp mod number of hours
-                    min = CDbl(tot_seconds) \ 60           ' number of minutes
+                    min = (CDbl(tot_seconds) - (CDbl(tot_seconds) Mod 60)) / 60           ' number of minutes
                     min = min - (min - Math.Floor(min))
                     sec = (CDbl(tot_seconds) Mod 60)       ' number of seconds
                 Case 2
-                    min = CDbl(tot_seconds) \ 60           ' number of minutes
+                    min = (CDbl(tot_seconds) - (CDbl(tot_seconds) Mod 60)) / 60           ' number of minutes
                     min = min - (min - Math.Floor(min))
                     sec = (CDbl(tot_seconds) Mod 60)       ' number of seconds
                 Case 3
