@@ -66,19 +66,21 @@ Public Class Clsmortgage
     End Sub
 
     Public Sub PropertyLetyears(ByVal Y As Integer)
-        Mo = Y * 2
+        Mo = Y * 12
     End Sub
 
     Public Sub PropertyGetyears()
-        Years = Mo / 2
+        Years = Mo / 12
     End Sub
 
     Public Sub PropertyGetpayment()
         Dim I As Double
-        ' A zero rate would make the formula below 0/0, so any zero input yields a payment of 0
-        ' instead.
-        If principal = 0 Or annualinterestrate = 0 Or Mo = 0 Then
+        ' A zero rate would make the formula below 0/0, so the principal is spread evenly over the
+        ' months instead; a zero principal or term yields a payment of 0.
+        If principal = 0 Or Mo = 0 Then
             payment = 0
+        ElseIf annualinterestrate = 0 Then
+            payment = principal / Mo
         Else
             I = annualinterestrate / 1200
             payment = -I * principal / ((I + 1) ^ ((-Mo)) - 1)
@@ -122,6 +124,8 @@ Public Class Clsmortgage
         MRATE = dRATE / 100 / dPERIODS
         varmthpay = dAMOUNT * (MRATE * ((1 + MRATE) ^ (dYEARS * dPERIODS)) / ((1 + MRATE) ^ (dYEARS _
          * dPERIODS) - 1))
+        ' A zero rate makes the formula above 0/0, so the amount is spread evenly over the periods.
+        If MRATE = 0 Then varmthpay = dAMOUNT / (dYEARS * dPERIODS)
 
 hell: Exit Sub
 L1: MsgBox(Err.Number & " " & Err.Description & " An Error Occurred In Class", MsgBoxStyle.Critical)
@@ -129,7 +133,7 @@ L1: MsgBox(Err.Number & " " & Err.Description & " An Error Occurred In Class", M
     End Sub
 
     Public Sub Calculate(ByVal Rate As Double, ByVal Years As Double, ByVal Periods As Double, ByVal LoanAmount As Double, _
-    ByVal ExtraPrincipal As Double, ByVal Escrow As Double, ByVal IMax As Double)
+    ByVal ExtraPrincipal As Double, ByVal Escrow As Double, ByRef IMax As Double)
         Dim PrincipalPayment As Double
         Dim InterestPayment As Double
         Dim TotalInterestPaid As Double
@@ -148,15 +152,15 @@ L1: MsgBox(Err.Number & " " & Err.Description & " An Error Occurred In Class", M
         ' Count, and index 0 stays unused.
         Count = Years * Periods
         mvarCount = Count
-        ReDim Preserve mvarRate(Count)
-        ReDim Preserve mvarPayment(Count)
-        ReDim Preserve mvarTerm(Count)
-        ReDim Preserve mvarPrincipalPayment(Count)
-        ReDim Preserve mvarInterestPayment(Count)
-        ReDim Preserve mvarLoanAmount(Count)
-        ReDim Preserve mvarTotalInterestPaid(Count)
-        ReDim Preserve mvarTotalPrincipalPaid(Count)
-        ReDim Preserve mvarTotalExtraPrincipal(Count)
+        ReDim mvarRate(Count)
+        ReDim mvarPayment(Count)
+        ReDim mvarTerm(Count)
+        ReDim mvarPrincipalPayment(Count)
+        ReDim mvarInterestPayment(Count)
+        ReDim mvarLoanAmount(Count)
+        ReDim mvarTotalInterestPaid(Count)
+        ReDim mvarTotalPrincipalPaid(Count)
+        ReDim mvarTotalExtraPrincipal(Count)
 
         'Determine the interest without Extras
         Dim pleft As Double

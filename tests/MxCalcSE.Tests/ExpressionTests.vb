@@ -145,6 +145,12 @@ Public Class ExpressionTests
             Dim table As DataTable = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
             Assert.Equal({12, 12}, {table.Rows.Count, table.Rows(11)(0)})
             Assert.Equal("661.86", Ctl(loan, "txtint").Text)
+            ' Without interest the principal is paid in equal parts, one a month.
+            Ctl(loan, "txtprincipal").Text = "1200"
+            Ctl(loan, "txtinterest").Text = "0"
+            CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
+            table = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
+            Assert.Equal({"100", "12"}, {Ctl(loan, "txtpay").Text, CStr(table.Rows.Count)})
         End Using
     End Sub
 
