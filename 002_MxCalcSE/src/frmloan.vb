@@ -97,6 +97,7 @@ Public Class frmloan
 
     Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
         calcloan()
+        flap11 = 0
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -125,8 +126,8 @@ Public Class frmloan
     Private Sub DataGrid1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DataGrid1.Click
 
         Try
-            ' Tapping row 0 shows no details.
-            If (DataGrid1.CurrentRowIndex <> 0) Then
+            ' A negative index means no row is selected, so no details are shown.
+            If (DataGrid1.CurrentRowIndex >= 0) Then
                 Dim varflap As Integer = 0
                 varflap = DataGrid1.CurrentRowIndex
 

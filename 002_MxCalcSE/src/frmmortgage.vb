@@ -134,6 +134,7 @@ errhand:
 
         ' This runs after the Try, so Back is enabled even when the calculation failed.
         MenuItem3.Enabled = True
+        flap11 = 0
 
     End Sub
     Private Sub MenuItem2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MenuItem2.Click
@@ -289,8 +290,8 @@ LoadHandler:
     Private Sub mflgrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mflgrid.Click
         Dim sMessage As String
         Try
-            ' Row 0 returns early, so tapping the first period shows no details.
-            If mflgrid.CurrentRowIndex = 0 Then Exit Sub
+            ' A negative index means no row is selected, so no details are shown.
+            If mflgrid.CurrentRowIndex < 0 Then Exit Sub
             sMessage = String.Concat("#  ", mflgrid.Item(mflgrid.CurrentRowIndex, 0), vbCrLf, "Interest Rate = ", mflgrid.Item(mflgrid.CurrentRowIndex, 1), vbCrLf, "Loan Amount = ", mflgrid.Item(mflgrid.CurrentRowIndex, 2), vbCrLf, "Payment = ", mflgrid.Item(mflgrid.CurrentRowIndex, 3), vbCrLf, "Applied Principal = ", mflgrid.Item(mflgrid.CurrentRowIndex, 4), vbCrLf, "Applied Interest = ", mflgrid.Item(mflgrid.CurrentRowIndex, 5), vbCrLf, "Total Interest = ", mflgrid.Item(mflgrid.CurrentRowIndex, 6), vbCrLf, "Total Principal = ", mflgrid.Item(mflgrid.CurrentRowIndex, 7), vbCrLf, "Total Extra = ", mflgrid.Item(mflgrid.CurrentRowIndex, 8), vbCrLf)
             MsgBox(sMessage)
         Catch
