@@ -231,12 +231,12 @@ Friend Class matrix2
         Dim M As New Mapack.Matrix(a1)
         Dim N As New Mapack.Matrix(b1)
         Dim X As New Mapack.Matrix(M.Rows, N.Columns)
-        X = M.Solve(N)
         Dim i, j As Integer
-        If Not (M.Rows = N.Rows) And Not (M.Columns = N.Columns) Then
+        If Not (M.Rows = N.Rows) Then
             Me._Error_Matrix = "Multiplication Error"
             Exit Sub
         End If
+        X = M.Solve(N)
 
 
         ' Writes into the existing MatrixData, which must already be sized for X.
