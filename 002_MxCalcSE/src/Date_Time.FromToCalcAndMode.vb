@@ -95,7 +95,7 @@ Partial Public Class Date_Time
                 txt_tFSec.Text = arr_temp(3)
             End If
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -178,7 +178,7 @@ Partial Public Class Date_Time
                 txt_tTSec.Text = arr_temp(3)
             End If
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show(ex.Message)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

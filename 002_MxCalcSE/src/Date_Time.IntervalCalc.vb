@@ -91,8 +91,7 @@ Partial Public Class Date_Time
             ' Runs only after both the texts and the visibility are final.
             Call Arrange_tFControl()
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show(ex.Message)
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -182,8 +181,7 @@ Partial Public Class Date_Time
                 txt_RSec.Text = arr_temp(3)
             End If
         Catch ex As Exception
-            System.Windows.Forms.MessageBox.Show(ex.Message)
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
