@@ -263,8 +263,8 @@ Partial Public Class Date_Time
                 End If
                 ' Changing the month can leave the day out of range, so it is pulled to
                 ' Max_Days; other days stay as typed.
-                If txt_TDay.Text > _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text) Then
-                    If txt_TDay.Text <> _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text) Then
+                If txt_TDay.Text >= 29 Then
+                    If txt_TDay.Text > _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text) Then
                         txt_TDay.Text = _Date.Max_Days(txt_TMonth.Text, txt_TYear.Text)
                     End If
                 End If
