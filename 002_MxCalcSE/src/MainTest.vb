@@ -43,7 +43,7 @@ Public Class MainTest
             End If
         Next testType
 
-        ' Assigned only after the scan completes.
+        ' Assigned after the scan, as it is at the early exit above.
         m_showLine = showLineFunc
     End Sub
 
