@@ -1,7 +1,8 @@
 /*
  * Stand-in for coredll.dll, the Windows CE system library, with the six calls the calculator
- * imports from it (Module2.vb, MxCalcSE.vb, ProcessInfo.vb). Built as libcoredll.so next to MxCalcSE.exe, where
- * Mono finds it for "coredll.dll" and "coredll". Windows are X11 top-level windows here.
+ * imports from it (Module2.vb, MxCalcSE.vb, ProcessInfo.vb). Built as libcoredll.so next to
+ * MxCalcSE.exe, where Mono finds it for "coredll.dll" and "coredll". Windows are X11 top-level
+ * windows here.
  */
 #include <stdio.h>
 #include <string.h>
