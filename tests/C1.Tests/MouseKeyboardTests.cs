@@ -19,6 +19,7 @@ namespace C1.Tests
 			public void Up(int x, int y)	{ OnMouseUp(new MouseEventArgs(MouseButtons.Left, 1, x, y, 0)); }
 			public void Drag(int x1, int y1, int x2, int y2)	{ Down(x1, y1); Move(x2, y2); Up(x2, y2); }
 			public void Key(Keys k)			{ OnKeyDown(new KeyEventArgs(k)); }
+			public void Release(Keys k)		{ OnKeyUp(new KeyEventArgs(k)); }
 			public void Type(char c)		{ OnKeyPress(new KeyPressEventArgs(c)); }
 		}
 
@@ -89,6 +90,11 @@ namespace C1.Tests
 			grid.Key(Keys.Enter);
 			Assert.Equal(3, grid.Row);
 			Assert.Equal(3, grid.Col);
+			// a released key reaches the grid's KeyUp subscribers
+			Keys released = Keys.None;
+			grid.KeyUp += (s, e) => released = e.KeyCode;
+			grid.Release(Keys.Enter);
+			Assert.Equal(Keys.Enter, released);
 		}
 
 		// typing finds rows by their display text; Backspace goes back to the shorter match

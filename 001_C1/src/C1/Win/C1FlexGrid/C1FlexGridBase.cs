@@ -4117,6 +4117,7 @@ namespace C1.Win.C1FlexGrid
 		{
 			_control = e.Control;
 			_shift = e.Shift;
+			base.OnKeyUp(e);
 		}
 		/// <summary>
 		/// Keeps the cursor keys, and Tab when <see cref="KeyActionTab"/> moves, for the grid
