@@ -398,7 +398,7 @@ ee:
         End If
     End Function
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
-
+        MyBase.OnKeyDown(e)
     End Sub
 
     Private Sub MxCalcSE_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

@@ -166,6 +166,16 @@ Public Class ExpressionTests
         End Using
     End Sub
 
+    ''' <summary>The Up arrow, when the window holds the focus, turns from math to trigonometry.</summary>
+    <Fact>
+    Public Sub UpArrow_TurnsToTheNextMode()
+        Mode("Menu_0")
+        Dim wndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic)
+        wndProc.Invoke(f, New Object() {Message.Create(f.Handle, &H100, New IntPtr(Keys.Up), IntPtr.Zero)})
+        Assert.Equal(2, Global_("Category"))
+        Assert.NotNull(FindKey(f, "sin("))
+    End Sub
+
     ''' <summary>At 32 bits a value with its top bit set keeps it through every base and "=".</summary>
     <Fact>
     Public Sub BaseConversionAt32Bits_KeepsTheTopBit()
