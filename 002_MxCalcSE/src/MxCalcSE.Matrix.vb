@@ -149,6 +149,8 @@ ee:
                     C1FlexGrid3.Select(0, index_select + 1)
                 End If
                 C1FlexGrid3.Cols.Remove(index_select)
+                ' The neighbour shown on the right moves one column left with the removal.
+                If last_SelCol > index_select Then last_SelCol = last_SelCol - 1
                 Matrix_btnClicked = Matrix_Operation.New_Matrix
                 txt_flexEdit_Focus()
             Else

@@ -54,7 +54,8 @@ Public Class MatrixTests
 
     ''' <summary>
     ''' A copy takes its source's size and cells and joins the strip; Resize opens on that size and
-    ''' pads the new row with zeros; Delete on the tapped name removes it and shows its neighbour.
+    ''' pads the new row with zeros; Delete on the tapped name removes it and shows its neighbour,
+    ''' whose keyed cells are then kept.
     ''' </summary>
     <Fact>
     Public Sub CopyResizeDelete_UpdateTheNameStrip()
@@ -82,6 +83,10 @@ Public Class MatrixTests
         Assert.Contains("Do you want to delete matrix B", dialogs.Seen)
         Assert.Equal("A C", Cells(strip, 0, 0))
         Assert.Equal("1 2 | 3 4 | 0 0", Cells(Grid("C1FlexGrid2"), 1, 1))
+        ' A cell keyed in the shown neighbour is kept when another matrix is shown and it comes back.
+        Tap(Grid("C1FlexGrid2"), 1, 1)
+        Press("9 Pic_GridLeft Pic_GridRight")
+        Assert.Equal("19 2 | 3 4 | 0 0", Cells(Grid("C1FlexGrid2"), 1, 1))
     End Sub
 
     ''' <summary>With a cell being keyed, the Delete key takes back the last digit, not the matrix.</summary>
