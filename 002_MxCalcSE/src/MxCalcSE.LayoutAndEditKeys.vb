@@ -337,11 +337,11 @@ Partial Public Class MxCalcSE
         End Try
     End Sub
     Public Function fact(ByVal NUM As Long)
-        Dim intResult As Integer
+        Dim intResult As Decimal
         Try
-            ' Zero is handled on the same path as negative numbers. Both limit branches write a
-            ' message to txtVal and return NUM unchanged.
-            If NUM < 0 Or NUM = 0 Then
+            ' Both limit branches write a message to txtVal and return NUM unchanged. Zero takes
+            ' the product below and gives 1, and 25! still fits the Decimal product.
+            If NUM < 0 Then
                 txtVal.Text = "Illegal Negative Factorial"
                 Return NUM
             ElseIf NUM > 25 Then

@@ -166,6 +166,12 @@ Public Class ExpressionTests
         End Using
     End Sub
 
+    ''' <summary>The form's factorial: 0! is 1, and 13! is past the Integer range.</summary>
+    <Fact>
+    Public Sub Factorial_OfZeroAndOfThirteen()
+        Assert.Equal({1D, 6227020800D}, {f.fact(0), f.fact(13)})
+    End Sub
+
     ''' <summary>The Up arrow, when the window holds the focus, turns from math to trigonometry.</summary>
     <Fact>
     Public Sub UpArrow_TurnsToTheNextMode()
