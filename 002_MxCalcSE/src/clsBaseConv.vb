@@ -349,16 +349,16 @@ Public Class clsBaseConv
     ''' <param name="val">Inparameter med talvärdet för konvertering</param>
     ''' <returns>string med värdet</returns>
     Public Function _ReturnResult(ByVal val) As String
-        ' A negative value gets one modulus added first, so -1 at 8 bits becomes 255 and prints as
-        ' "FF" in hex.
+        ' A negative value is reduced by the modulus and gets one modulus added first, so -1 at
+        ' 8 bits becomes 255 and prints as "FF" in hex, and -300 becomes 212.
         If val < 0 Then
             Select Case tbit
                 Case 0
-                    val = val + 256
+                    val = val Mod 256 + 256
                 Case 1
-                    val = val + 65536L
+                    val = val Mod 65536L + 65536L
                 Case 2
-                    val = val + 4294967296
+                    val = val Mod 4294967296 + 4294967296
             End Select
         End If
 

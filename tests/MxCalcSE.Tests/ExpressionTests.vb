@@ -106,6 +106,7 @@ Public Class ExpressionTests
     <InlineData(1, 0, "1 1 0 0 and_nand 1 0 1 0 =", "1000")>
     <InlineData(2, 0, "SHIFT A_not 5 MID19 =", "FA")>
     <InlineData(0, 1, "SHIFT 3 B_lsh 4 =", "48")>
+    <InlineData(0, 0, "1 - 2 5 5 - 2 5 5 =", "3")>
     Public Sub BaseConversionOperators(ByVal base As Integer, ByVal bit As Integer, ByVal keys As String, ByVal expected As String)
         Mode("Menu_16")
         Do Until Global_("tbase") = base
