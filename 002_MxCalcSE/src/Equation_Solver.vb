@@ -458,9 +458,10 @@ Public Class Equation_Solver
         ' every row below it, so column J becomes zero under the diagonal.
         For J = 1 To 2
             For I = J + 1 To 3
-                ' If both the pivot and the entry below it are zero, no swap can help and the
-                ' solve stops.
+                ' If both the pivot and the entry below it are zero, a later row may still give the
+                ' swap. After the last row no swap can help and the solve stops.
                 If array(I, J) = 0 And array(J, J) = 0 Then
+                    If I < 3 Then Continue For
                     MsgBox("Invalid or Inconplete set of equations")
                     Exit Sub
                 End If

@@ -167,6 +167,18 @@ Public Class ExpressionTests
         End Using
     End Sub
 
+    ''' <summary>Three linear equations where only the third has an x: y+z=3, 2y+z=4, x+y+z=6.</summary>
+    <Fact>
+    Public Sub Solver_ThreeLinearEquations_OnlyTheLastWithX()
+        Mode("Menu_8")
+        Using solver As Form = Global_("obj_Solver")
+            Press(solver, "_lst")
+            Pick(Ctl(solver, "lst_Functions"), "Cubic Simultaneous")
+            Press(solver, "txt_X1 0 txt_Y1 1 txt_Z1 1 txt_E1 3 txt_X2 0 txt_Y2 2 txt_Z2 1 txt_E2 4 txt_X3 1 txt_Y3 1 txt_Z3 1 txt_E3 6 btn_1")
+            Assert.Equal("3 1 2", Ctl(solver, "txt_RX").Text & " " & Ctl(solver, "txt_RY").Text & " " & Ctl(solver, "txt_RZ").Text)
+        End Using
+    End Sub
+
     ''' <summary>The form's factorial: 0! is 1, and 13! is past the Integer range.</summary>
     <Fact>
     Public Sub Factorial_OfZeroAndOfThirteen()
