@@ -93,9 +93,9 @@ Public Class Clsmortgage
         Ba(0) = principal
         ' Rounds the payment to cents before the schedule is built.
         mp = System.Math.Round(payment / 100 * 100, 2)
-        ' Ends only once a balance reaches zero or below, so the payment must exceed the first
-        ' month's interest.
-        Do While Ba(count) > 0
+        ' Ends once a balance reaches zero or below, or after the term's months, so a payment that
+        ' does not exceed the month's interest cannot keep the loop going.
+        Do While Ba(count) > 0 And count < Mo
             count = count + 1
             ReDim Preserve Ba(count)
             ' Interest accrues on the previous balance before the payment is subtracted; swapping

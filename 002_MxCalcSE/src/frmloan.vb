@@ -180,8 +180,8 @@ Public Class frmloan
                 Dim IntpaidAccumu As Double
                 Dim varc As Double
 
-                ' CInt rounds half to even, so "2.5" years becomes 2 years, or 24 months.
-                varmonths = CInt(Trim(txtyears.Text)) * 12
+                ' The years are turned into months before rounding, so "2.5" years is 30 months.
+                varmonths = CInt(CDbl(Trim(txtyears.Text)) * 12)
                 loantest.principal = CDbl(txtprincipal.Text)
                 loantest.PropertyLetmonths(varmonths)
                 loantest.annualinterestrate = CDbl(txtinterest.Text)

@@ -81,13 +81,13 @@ errhand:
             Dim TotalCount As Long
             ' One row per payment period, e.g. a 30 year term at 12 periods per year gives 360
             ' rows at most.
-            TotalCount = CLng(Trim(txtterm.Text)) * CLng(Trim(txtperiods.Text))
+            TotalCount = CLng(CDbl(Trim(txtterm.Text)) * CLng(Trim(txtperiods.Text)))
 
 
             ' Arguments go in the order rate, term, periods, loan amount, extra, escrow, period
             ' count. A failed conversion here jumps to the empty Catch with no message, and the
             ' grid keeps its previous binding.
-            Call X.Calculate(CDbl(Trim(txtrate.Text)), CLng(Trim(txtterm.Text)), CLng(Trim(txtperiods.Text)), CDbl(Trim(txtloanamount.Text)), CDbl(Trim(txtextra.Text)), CDbl(Trim(txtescrow.Text)), TotalCount)
+            Call X.Calculate(CDbl(Trim(txtrate.Text)), CDbl(Trim(txtterm.Text)), CLng(Trim(txtperiods.Text)), CDbl(Trim(txtloanamount.Text)), CDbl(Trim(txtextra.Text)), CDbl(Trim(txtescrow.Text)), TotalCount)
 
             Dim dset As New System.Data.DataSet("CustomerOrders")
             For iter = 1 To TotalCount

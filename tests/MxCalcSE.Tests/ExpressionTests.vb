@@ -152,6 +152,27 @@ Public Class ExpressionTests
             CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
             table = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
             Assert.Equal({"100", "12"}, {Ctl(loan, "txtpay").Text, CStr(table.Rows.Count)})
+            ' A year and a half is 18 months, and a term of no months lists none.
+            For Each term As String() In {New String() {"1.5", "66.67", "18"}, New String() {"0", "0", "0"}}
+                Ctl(loan, "txtyears").Text = term(0)
+                CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
+                table = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
+                Assert.Equal({term(1), term(2)}, {Ctl(loan, "txtpay").Text, CStr(table.Rows.Count)})
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>AMORT: a term of a year and a half at 12 periods a year is 18 periods.</summary>
+    <Fact>
+    Public Sub Amortization_TakesAFractionalTerm()
+        Mode("Menu_4")
+        Press("AMORT")
+        Using amort As Form = Global_("objAmort")
+            For Each box As String() In {New String() {"txtloanamount", "1800"}, New String() {"txtrate", "12"}, New String() {"txtterm", "1.5"}, New String() {"txtperiods", "12"}, New String() {"txtextra", "0"}, New String() {"txtescrow", "0"}}
+                Ctl(amort, box(0)).Text = box(1)
+            Next
+            CType(amort.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(amort), MenuItem).PerformClick()
+            Assert.Equal(18, CType(CType(Ctl(amort, "mflgrid"), DataGrid).DataSource, DataTable).Rows.Count)
         End Using
     End Sub
 
