@@ -145,8 +145,9 @@ Partial Public Class Webmoney
     End Function
     ''' <summary>
     ''' The order matters. Rates are rewritten first, then the update time is stored, then the boxes
-    ''' are cleared and Factor re-read so later conversions use the new rates. Any exception is
-    ''' swallowed, leaving whatever was written so far.
+    ''' are cleared and Factor re-read so later conversions use the new rates. An exception, such
+    ''' as from a failed download or a reply without one of the codes, hides the progress panel
+    ''' and is reported, leaving whatever was written so far.
     ''' </summary>
     Private Sub Update_Click()
         Try
@@ -178,7 +179,8 @@ Partial Public Class Webmoney
             TextBox1.Focus()
 
         Catch ex As Exception
-
+            pnl_web.Visible = False
+            MsgBox("Currency not updated")
         End Try
 
     End Sub

@@ -58,6 +58,21 @@ Public Class CurrencyTests
         Assert.Equal(Math.Round(100 * Rate("JPY") / Rate("USD"), 3), CDbl(Ctl("TextBox3").Text))
     End Sub
 
+    ''' <summary>The connection check goes to the stand-in, the quotes request to a port where nothing listens.</summary>
+    Private Class QuotesUnreachable
+        Implements IWebProxy
+        Public Stub As Uri
+        Public Property Credentials As ICredentials Implements IWebProxy.Credentials
+
+        Public Function GetProxy(ByVal destination As Uri) As Uri Implements IWebProxy.GetProxy
+            Return If(destination.Host = "m.yahoo.com", Stub, New Uri("http://127.0.0.1:9"))
+        End Function
+
+        Public Function IsBypassed(ByVal host As Uri) As Boolean Implements IWebProxy.IsBypassed
+            Return False
+        End Function
+    End Class
+
     ''' <summary>Presses the Update key (the keypad key the window dispatches as "btn_0").</summary>
     Private Function PressUpdate() As List(Of String)
         Using dialogs As New DialogHelper()
@@ -85,7 +100,8 @@ Public Class CurrencyTests
 
     ''' <summary>
     ''' With the stand-in: "Currency updated", its rates stored, the update time kept, conversions
-    ''' with the new rates. Once it is gone: the missing-Internet message, and the rates stay.
+    ''' with the new rates. When only the quotes fail: the failure told, the progress panel gone and
+    ''' the rates kept. Once it is gone: the missing-Internet message, and the rates stay.
     ''' </summary>
     <Fact>
     Public Sub Update_TakesTheServicesRates_AndKeepsThemWithoutIt()
@@ -108,9 +124,14 @@ Public Class CurrencyTests
             Assert.InRange(DateTime.Parse(ds.Tables("CURRENCY").Rows(0)("updatetime"), New CultureInfo("en-US")), started, Now)
             Convert100()
 
+            Dim stored As String = File.ReadAllText(Path.Combine(dir, "MxCalcSECurrency.xml"))
+            WebRequest.DefaultWebProxy = New QuotesUnreachable With {.Stub = CType(WebRequest.DefaultWebProxy, WebProxy).Address}
+            Assert.Equal("Currency not updated", PressUpdate().Last())
+            Assert.False(Ctl("pnl_web").Visible)
+            Assert.Equal(stored, File.ReadAllText(Path.Combine(dir, "MxCalcSECurrency.xml")))
+
             proxy.Kill()
             proxy.WaitForExit()
-            Dim stored As String = File.ReadAllText(Path.Combine(dir, "MxCalcSECurrency.xml"))
             Assert.StartsWith("An Internet connection is not available", PressUpdate().Single())
             Assert.Equal(stored, File.ReadAllText(Path.Combine(dir, "MxCalcSECurrency.xml")))
         Finally
