@@ -176,28 +176,27 @@ Public Class ExpressionTests
         End Using
     End Sub
 
-    ''' <summary>The solver's two linear equations where the first has no x: 0x+2y=4, x+y=5.</summary>
-    <Fact>
-    Public Sub Solver_TwoLinearEquations_FirstWithoutX()
+    ''' <summary>Keys equations of this kind into the solver and solves them; the results as "x y z".</summary>
+    Private Function Solve(ByVal kind As String, ByVal keys As String) As String
         Mode("Menu_8")
         Using solver As Form = Global_("obj_Solver")
             Press(solver, "_lst")
-            Pick(Ctl(solver, "lst_Functions"), "Quadratic Simultaneous")
-            Press(solver, "txt_X1 0 txt_Y1 2 txt_E1 4 txt_X2 1 txt_Y2 1 txt_E2 5 btn_1")
-            Assert.Equal("3 2", Ctl(solver, "txt_RX").Text & " " & Ctl(solver, "txt_RY").Text)
+            Pick(Ctl(solver, "lst_Functions"), kind)
+            Press(solver, keys & " btn_1")
+            Return (Ctl(solver, "txt_RX").Text & " " & Ctl(solver, "txt_RY").Text & " " & Ctl(solver, "txt_RZ").Text).Trim()
         End Using
+    End Function
+
+    ''' <summary>The solver's two linear equations where the first has no x: 0x+2y=4, x+y=5.</summary>
+    <Fact>
+    Public Sub Solver_TwoLinearEquations_FirstWithoutX()
+        Assert.Equal("3 2", Solve("Quadratic Simultaneous", "txt_X1 0 txt_Y1 2 txt_E1 4 txt_X2 1 txt_Y2 1 txt_E2 5"))
     End Sub
 
     ''' <summary>Three linear equations where only the third has an x: y+z=3, 2y+z=4, x+y+z=6.</summary>
     <Fact>
     Public Sub Solver_ThreeLinearEquations_OnlyTheLastWithX()
-        Mode("Menu_8")
-        Using solver As Form = Global_("obj_Solver")
-            Press(solver, "_lst")
-            Pick(Ctl(solver, "lst_Functions"), "Cubic Simultaneous")
-            Press(solver, "txt_X1 0 txt_Y1 1 txt_Z1 1 txt_E1 3 txt_X2 0 txt_Y2 2 txt_Z2 1 txt_E2 4 txt_X3 1 txt_Y3 1 txt_Z3 1 txt_E3 6 btn_1")
-            Assert.Equal("3 1 2", Ctl(solver, "txt_RX").Text & " " & Ctl(solver, "txt_RY").Text & " " & Ctl(solver, "txt_RZ").Text)
-        End Using
+        Assert.Equal("3 1 2", Solve("Cubic Simultaneous", "txt_X1 0 txt_Y1 1 txt_Z1 1 txt_E1 3 txt_X2 0 txt_Y2 2 txt_Z2 1 txt_E2 4 txt_X3 1 txt_Y3 1 txt_Z3 1 txt_E3 6"))
     End Sub
 
     ''' <summary>The form's factorial: 0! is 1, and 13! is past the Integer range.</summary>
