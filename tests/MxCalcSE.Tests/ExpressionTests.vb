@@ -133,6 +133,11 @@ Public Class ExpressionTests
         Assert.Equal("Size = 2 x 2", Ctl("lbl_ResultSize").Text)
     End Sub
 
+    ''' <summary>Picks Calculate (MenuItem1) on the loan or amortisation window.</summary>
+    Private Sub Calculate(ByVal window As Form)
+        CType(window.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(window), MenuItem).PerformClick()
+    End Sub
+
     ''' <summary>LOAN: 10000 at 12 % for a year is paid off in month 12, which is listed and counted.</summary>
     <Fact>
     Public Sub Loan_ListsAndCountsThePayoffMonth()
@@ -142,20 +147,20 @@ Public Class ExpressionTests
             Ctl(loan, "txtprincipal").Text = "10000"
             Ctl(loan, "txtinterest").Text = "12"
             Ctl(loan, "txtyears").Text = "1"
-            CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
+            Calculate(loan)
             Dim table As DataTable = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
             Assert.Equal({12, 12}, {table.Rows.Count, table.Rows(11)(0)})
             Assert.Equal("661.86", Ctl(loan, "txtint").Text)
             ' Without interest the principal is paid in equal parts, one a month.
             Ctl(loan, "txtprincipal").Text = "1200"
             Ctl(loan, "txtinterest").Text = "0"
-            CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
+            Calculate(loan)
             table = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
             Assert.Equal({"100", "12"}, {Ctl(loan, "txtpay").Text, CStr(table.Rows.Count)})
             ' A year and a half is 18 months, and a term of no months lists none.
             For Each term As String() In {New String() {"1.5", "66.67", "18"}, New String() {"0", "0", "0"}}
                 Ctl(loan, "txtyears").Text = term(0)
-                CType(loan.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(loan), MenuItem).PerformClick()
+                Calculate(loan)
                 table = CType(Ctl(loan, "DataGrid1"), DataGrid).DataSource
                 Assert.Equal({term(1), term(2)}, {Ctl(loan, "txtpay").Text, CStr(table.Rows.Count)})
             Next
@@ -171,7 +176,7 @@ Public Class ExpressionTests
             For Each box As String() In {New String() {"txtloanamount", "1800"}, New String() {"txtrate", "12"}, New String() {"txtterm", "1.5"}, New String() {"txtperiods", "12"}, New String() {"txtextra", "0"}, New String() {"txtescrow", "0"}}
                 Ctl(amort, box(0)).Text = box(1)
             Next
-            CType(amort.GetType().GetProperty("MenuItem1", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(amort), MenuItem).PerformClick()
+            Calculate(amort)
             Assert.Equal(18, CType(CType(Ctl(amort, "mflgrid"), DataGrid).DataSource, DataTable).Rows.Count)
         End Using
     End Sub
